@@ -1,0 +1,636 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.IO
+
+Partial Public Class frmWizard
+	Inherits System.Windows.Forms.Form
+    ''' <summary>
+    ''' Enabling a sensor turns on its column of weighting cells only for controllers that are
+    ''' enabled, and only if TemperatureDB reports a response. Disabling turns off all eight cells
+    ''' regardless. Sensors 11 and 12 follow the same pattern.
+    ''' </summary>
+    Private Sub Sensor10Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If Sensor10Enable.Checked Then
+            Sensor10Label1.Enabled = True
+            Sensor10Label2.Enabled = True
+            Sensor10Use.Enabled = True
+            Sensor10TempLimit.Enabled = True
+            Sensor10TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(DSCALE).Response) Then
+                GridBoxJ8.Enabled = True
+            End If
+
+            ' The chart channel is shown only for a responding sensor, but it is hidden
+            ' unconditionally when the sensor is disabled.
+            If TemperatureDB(DSCALE).Response Then frmPlot.Temperature.Channel(9).Visible = True
+            If TemperatureDB(DSCALE).Response Then frmPlot.Temperature.Channel(9).VisibleInLegend = True
+            ' The device is told only when OKToWrite is True, so toggling while it is False
+            ' changes the form and chart alone.
+            If OKToWrite = True Then ReenableTemp(9)
+        ElseIf Sensor10Enable.Checked = False Then
+            Sensor10Label1.Enabled = False
+            Sensor10Label2.Enabled = False
+            Sensor10Use.Enabled = False
+            Sensor10TempLimit.Enabled = False
+            Sensor10TempLabel.Enabled = False
+            GridBoxJ1.Enabled = False
+            GridBoxJ2.Enabled = False
+            GridBoxJ3.Enabled = False
+            GridBoxJ4.Enabled = False
+            GridBoxJ5.Enabled = False
+            GridBoxJ6.Enabled = False
+            GridBoxJ7.Enabled = False
+            GridBoxJ8.Enabled = False
+            frmPlot.Temperature.Channel(9).Visible = False
+            frmPlot.Temperature.Channel(9).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(9)
+        End If
+    End Sub
+    Private Sub Sensor11Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If Sensor11Enable.Checked Then
+            Sensor11Label1.Enabled = True
+            Sensor11Label2.Enabled = True
+            Sensor11Use.Enabled = True
+            Sensor11TempLimit.Enabled = True
+            Sensor11TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(11).Response) Then
+                GridBoxK8.Enabled = True
+            End If
+
+            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(DSCALE).Visible = True
+            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(DSCALE).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(DSCALE)
+        ElseIf Sensor11Enable.Checked = False Then
+            Sensor11Label1.Enabled = False
+            Sensor11Label2.Enabled = False
+            Sensor11Use.Enabled = False
+            Sensor11TempLimit.Enabled = False
+            Sensor11TempLabel.Enabled = False
+            GridBoxK1.Enabled = False
+            GridBoxK2.Enabled = False
+            GridBoxK3.Enabled = False
+            GridBoxK4.Enabled = False
+            GridBoxK5.Enabled = False
+            GridBoxK6.Enabled = False
+            GridBoxK7.Enabled = False
+            GridBoxK8.Enabled = False
+            frmPlot.Temperature.Channel(DSCALE).Visible = False
+            frmPlot.Temperature.Channel(DSCALE).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(DSCALE)
+        End If
+    End Sub
+    Private Sub Sensor12Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If Sensor12Enable.Checked Then
+            Sensor12Label1.Enabled = True
+            Sensor12Label2.Enabled = True
+            Sensor12Use.Enabled = True
+            Sensor12TempLimit.Enabled = True
+            Sensor12TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(12).Response) Then
+                GridBoxL8.Enabled = True
+            End If
+
+            If TemperatureDB(12).Response Then frmPlot.Temperature.Channel(11).Visible = True
+            If TemperatureDB(12).Response Then frmPlot.Temperature.Channel(11).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(11)
+        ElseIf Sensor12Enable.Checked = False Then
+            Sensor12Label1.Enabled = False
+            Sensor12Label2.Enabled = False
+            Sensor12Use.Enabled = False
+            Sensor12TempLimit.Enabled = False
+            Sensor12TempLabel.Enabled = False
+            GridBoxL1.Enabled = False
+            GridBoxL2.Enabled = False
+            GridBoxL3.Enabled = False
+            GridBoxL4.Enabled = False
+            GridBoxL5.Enabled = False
+            GridBoxL6.Enabled = False
+            GridBoxL7.Enabled = False
+            GridBoxL8.Enabled = False
+            frmPlot.Temperature.Channel(11).Visible = False
+            frmPlot.Temperature.Channel(11).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(11)
+        End If
+    End Sub
+    Private Sub LogBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+
+        Dim Temp As String = Directory.GetCurrentDirectory()
+        Dim Temp2 As Array
+        ' The dialog preselects the current log name. LogFile changes only when the user presses
+        ' OK.
+        SaveFileDialog1.FileName = LogFile.Text
+        If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            LogFile.Text = SaveFileDialog1.FileName
+        End If
+        ' The second log name is formed by inserting "DTS" before the first dot: "run.csv" gives
+        ' "runDTS.csv" and "run" gives "runDTS". Only the first two pieces are used, so "a.b.c"
+        ' gives "aDTS.b". This runs even when the dialog is cancelled, using whatever LogFile
+        ' holds.
+        Temp2 = Split(LogFile.Text, ".")
+
+        ' User doesn't want extension in message script file name
+        If Temp2.Length = 1 Then
+            DTSLogFile.Text = Temp2(0) & "DTS"
+        Else
+            DTSLogFile.Text = Temp2(0) & "DTS." & Temp2(1)
+
+        End If
+
+
+        Directory.SetCurrentDirectory(Temp) 'needed because "GetOpen" changes WD
+
+    End Sub
+    Private Sub LogYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If LogYN.Checked Then
+            LogFile.Enabled = True
+            LogBrowseButton.Enabled = True
+        Else
+            LogFile.Enabled = False
+            LogBrowseButton.Enabled = False
+        End If
+    End Sub
+    Private Sub INIBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        Dim Temp As String = Directory.GetCurrentDirectory()
+
+
+        If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+            INIFile.Text = OpenFileDialog1.FileName
+        End If
+
+
+        Directory.SetCurrentDirectory(Temp) 'needed because "GetOpen" changes WD
+    End Sub
+    Private Sub INIfileYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        If INIfileYN.Checked Then
+            INIFile.Enabled = True
+            INIBrowseButton.Enabled = True
+        Else
+            INIFile.Enabled = False
+            INIBrowseButton.Enabled = False
+            ' Unchecking clears the settings file path, whereas LogYN keeps the log name when it
+            ' is unchecked.
+            INIFile.Text = ""
+        End If
+    End Sub
+    Private Sub ScreenSaver_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' The wizard cannot advance until this box is checked.
+        If ScreenSaver.Checked Then
+            NextButton.Enabled = True
+        Else
+            NextButton.Enabled = False
+        End If
+    End Sub
+    Private Sub GridBox_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+
+        Dim testx, testy As Integer
+        Dim min, max As Integer
+        Dim Converted As String
+        Dim TestSingle As Single
+        Dim CopyOldText As String
+        min = 0 : max = 100
+        ' A pending Fired skips validation entirely and only clears the flag, so one skipped call
+        ' always resets it.
+        If Fired = True Then GoTo exitsub
+        ' Cells display values as "45 %", so the percent sign is removed before checking. The
+        ' remaining "45 " still parses because trailing spaces are allowed.
+        Converted = Replace(Grid(CurrentBoxX, CurrentBoxY).Text, "%", String.Empty)
+
+        If CheckBoxData(Converted, min, max) = True And Single.TryParse(Converted, TestSingle) = True Then
+
+            If OKToWrite = True Then
+                ' Grid positions are 1-based and device indices are 0-based, and the arguments are
+                ' swapped: Y (1..8) becomes the first index 0..7 and X (1..12) the second index
+                ' 0..11.
+                If SetPWMWeighting(CurrentBoxY - 1, CurrentBoxX - 1, TestSingle) = True Then
+                    ' The unrounded value is written, but the cell is redisplayed to a whole
+                    ' percent, so 45.6 shows as "46 %". This happens only after a successful
+                    ' write. With OKToWrite False the text stays as typed.
+                    Grid(CurrentBoxX, CurrentBoxY).Text = Convert.ToString(FormatNumber(TestSingle, 0)) & " %"
+                Else
+                    MsgBox("Error writing new PWM weighting to memory")
+                End If
+            End If
+
+        Else
+            'a problem exists so gen error message
+            testx = CurrentBoxX
+            testy = CurrentBoxY
+            CopyOldText = OldText
+            MsgBox("New weighting value is invalid." & vbCr & vbCr & _
+            "Expecting a temperature between " & min & "% and " & max & "%", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+            'return focus to the input box
+            Grid(testx, testy).Focus()
+            ' Focus is returned first, then the old text is restored and fully selected, so typing
+            ' replaces it rather than appending to it.
+            Grid(testx, testy).Text = CopyOldText
+            Grid(testx, testy).Select(0, CopyOldText.Length)
+            Exit Sub
+        End If
+exitsub:
+        Fired = False
+    End Sub
+    Private Sub PWMBox_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+
+        Dim testx, testy As Integer
+        Dim SingleValue As Single
+        Dim CopyOldText As String
+        ' Fired is set just before each validation message box and left set on exit, so the
+        ' LostFocus raised while the message box takes focus is skipped once instead of showing a
+        ' second message. The skip also clears it.
+        If Fired = True Then
+            Fired = False
+            Exit Sub
+        End If
+
+        Dim text As String = PWMBox(CurrentBoxX, CurrentBoxY).Text
+        If CheckBoxData(text, 0, 100) = True Then
+            'its a valid number
+            SingleValue = text
+
+
+            ' The three rows keep min < max and min <= on < max. The on value is always checked
+            ' against min and max, but min and max are checked against on only in mode 1. Example
+            ' with min 20, on 50, max 80: a new min of 80 or max of 20 is rejected, an on of 80 is
+            ' rejected, and an on of 20 is accepted.
+            Select Case CurrentBoxY
+
+                Case 1 'Min Duty Cycle
+
+                    'Make sure min PWM is lower than on PWM in on/off mode.
+                    If (GetPWMMode(CurrentBoxX - 1) = 1) Then
+                        ' In mode 1 the min may equal the on value but not exceed it. With on at
+                        ' 50, a min of 50 is accepted and 51 is rejected.
+                        If (SingleValue > GetPWMDutyOn(CurrentBoxX - 1)) Then
+                            Fired = True
+                            testx = CurrentBoxX
+                            testy = CurrentBoxY
+                            CopyOldText = OldText
+                            MsgBox("New Min Duty Cycle value must be <= On Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                            'return focus to the input box
+                            PWMBox(testx, testy).Focus()
+                            PWMBox(testx, testy).Text = CopyOldText
+                            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                            Exit Sub
+                        End If
+                    End If
+
+                    'Make sure min PWM is lower than max PWM
+                    If (SingleValue >= GetPWMDutyMax(CurrentBoxX - 1)) Then
+                        Fired = True
+                        testx = CurrentBoxX
+                        testy = CurrentBoxY
+                        CopyOldText = OldText
+                        MsgBox("New Min Duty Cycle value must be <= Max Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                        'return focus to the input box
+                        PWMBox(testx, testy).Focus()
+                        PWMBox(testx, testy).Text = CopyOldText
+                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        Exit Sub
+                    End If
+
+                    ' Values reach the device only when OKToWrite is True. Otherwise the box keeps
+                    ' the accepted text and nothing is sent.
+                    If OKToWrite = True Then
+                        'send PWM min value
+                        SetPWMDutyMin(CurrentBoxX - 1, SingleValue)
+                    End If
+
+                Case 2 'On Duty Cycle
+
+                    'Make sure on PWM is between min and max PWM.
+                    If (SingleValue < GetPWMDutyMin(CurrentBoxX - 1)) Then
+                        Fired = True
+                        testx = CurrentBoxX
+                        testy = CurrentBoxY
+                        CopyOldText = OldText
+                        MsgBox("New On Duty Cycle value must be >= Min Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                        'return focus to the input box
+                        PWMBox(testx, testy).Focus()
+                        PWMBox(testx, testy).Text = CopyOldText
+                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        Exit Sub
+                    Else
+                        ' A value equal to max is rejected here, so on must stay strictly below
+                        ' max.
+                        If (SingleValue >= GetPWMDutyMax(CurrentBoxX - 1)) Then
+                            Fired = True
+                            testx = CurrentBoxX
+                            testy = CurrentBoxY
+                            CopyOldText = OldText
+                            MsgBox("New On Duty Cycle value must be <= Max Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                            'return focus to the input box
+                            PWMBox(testx, testy).Focus()
+                            PWMBox(testx, testy).Text = CopyOldText
+                            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                            Exit Sub
+                        End If
+                    End If
+
+                    If OKToWrite = True Then
+                        'send PWM on value
+                        SetPWMDutyOn(CurrentBoxX - 1, SingleValue)
+                    End If
+
+
+                Case 3 'Max Duty Cycle
+
+                    'Make sure max PWM is higher than min PWM
+                    If (SingleValue <= GetPWMDutyMin(CurrentBoxX - 1)) Then
+                        Fired = True
+                        testx = CurrentBoxX
+                        testy = CurrentBoxY
+                        CopyOldText = OldText
+                        MsgBox("New Max Duty Cycle value must be >= Min Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                        'return focus to the input box
+                        PWMBox(testx, testy).Focus()
+                        PWMBox(testx, testy).Text = CopyOldText
+                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        Exit Sub
+                    Else
+                        'Make sure max PWM is higher than on PWM in on/off mode.
+                        If (GetPWMMode(CurrentBoxX - 1) = 1) Then
+                            ' In mode 1 max must be strictly above on. A max equal to on is
+                            ' rejected.
+                            If (SingleValue <= GetPWMDutyOn(CurrentBoxX - 1)) Then
+                                Fired = True
+                                testx = CurrentBoxX
+                                testy = CurrentBoxY
+                                CopyOldText = OldText
+                                MsgBox("New Max Duty Cycle value must be >= On Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+
+                                'return focus to the input box
+                                PWMBox(testx, testy).Focus()
+                                PWMBox(testx, testy).Text = CopyOldText
+                                PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                                Exit Sub
+                            End If
+                        End If
+                    End If
+
+                    If OKToWrite = True Then
+                        'send PWM max value
+                        SetPWMDutyMax(CurrentBoxX - 1, SingleValue)
+                    End If
+
+                Case Else
+
+            End Select
+
+
+        Else
+            'a problem exists so generate error message
+            Fired = True
+            ' The box coordinates and OldText are copied before the message box, so a GotFocus on
+            ' another box while it is shown cannot redirect the restore.
+            testx = CurrentBoxX
+            testy = CurrentBoxY
+            CopyOldText = OldText
+            ' CheckBoxData has already rejected the text, so a value that parses is reported as
+            ' out of range: a negative one as below 0, anything else as above 100.
+            If Single.TryParse(text, SingleValue) = True Then
+                If SingleValue < 0 Then
+                    MsgBox("New Duty Cycle value cannot be < 0", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+                Else
+                    MsgBox("New Duty Cycle value cannot be > 100", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+                End If
+            Else
+                MsgBox("Invalid Duty Cycle value specified", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
+            End If
+
+            'return focus to the input box
+            PWMBox(testx, testy).Focus()
+            PWMBox(testx, testy).Text = CopyOldText
+            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+            Exit Sub
+        End If
+
+        ' This is reached only after an accepted value, so no skip is left pending.
+        Fired = False
+    End Sub
+    Private Sub GridBox_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+        ' Any keystroke in a cell clears Fired, so the next focus loss validates the edited text
+        ' again.
+        Fired = False
+        ' Enter moves focus to the Next button, which raises LostFocus on this cell, so the value
+        ' is validated and written before the user moves on.
+        If eventArgs.KeyChar = ChrW(13) Then NextButton.Focus()
+    End Sub
+    Private Sub PWMBox_KeyPress(ByVal eventSender As System.Object, ByVal eventArgs As System.Windows.Forms.KeyPressEventArgs)
+        Fired = False
+        If eventArgs.KeyChar = ChrW(13) Then NextButton.Focus()
+    End Sub
+    Private Sub GridBox_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' This handler is shared by all 12 x 8 cells, so the focused cell is found by scanning.
+        ' CurrentBoxX runs 1..12 and CurrentBoxY 1..8, and OldText keeps the text from before the
+        ' edit for restoring after a rejected entry.
+        Dim k, i As Integer
+        For k = 1 To 12
+            For i = 1 To 8
+                If Grid(k, i).ContainsFocus Then
+                    CurrentBoxX = k : CurrentBoxY = i
+                    OldText = Grid(k, i).Text
+                End If
+            Next i
+        Next k
+    End Sub
+    Private Sub PWMBox_GotFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' This is the same scan over the 8 x 3 duty-cycle boxes. CurrentBoxX 1..8 picks the
+        ' controller and CurrentBoxY 1..3 picks the min, on or max row.
+        Dim k, i As Integer
+        For k = 1 To 8
+            For i = 1 To 3
+                If PWMBox(k, i).ContainsFocus Then
+                    CurrentBoxX = k : CurrentBoxY = i
+                    OldText = PWMBox(k, i).Text
+                End If
+
+            Next i
+        Next k
+    End Sub
+    Private Sub Fan1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        ' Chart channels are 0-based, so Fan1 is channel 0. The title updates even when OKToWrite
+        ' is False.
+        frmPlot.FanRPM.Channel(0).TitleText = Fan1Use.SelectedItem
+        ' The list position is sent as the usage code, so the item order in each Fan and FC list
+        ' has to match the device codes.
+        If OKToWrite = True Then SetFanUsage(0, Fan1Use.SelectedIndex)
+    End Sub
+    Private Sub Fan2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(1).TitleText = Fan2Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(1, Fan2Use.SelectedIndex)
+    End Sub
+    Private Sub Fan3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(2).TitleText = Fan3Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(2, Fan3Use.SelectedIndex)
+    End Sub
+    Private Sub Fan4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(3).TitleText = Fan4Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(3, Fan4Use.SelectedIndex)
+    End Sub
+    Private Sub Fan5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(4).TitleText = Fan5Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(4, Fan5Use.SelectedIndex)
+    End Sub
+    Private Sub Fan6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(5).TitleText = Fan6Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(5, Fan6Use.SelectedIndex)
+    End Sub
+    Private Sub Fan7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(6).TitleText = Fan7Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(6, Fan7Use.SelectedIndex)
+    End Sub
+    Private Sub Fan8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanRPM.Channel(7).TitleText = Fan8Use.SelectedItem
+        If OKToWrite = True Then SetFanUsage(7, Fan8Use.SelectedIndex)
+    End Sub
+    Private Sub FC1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(0).TitleText = FC1Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(0, FC1Use.SelectedIndex)
+    End Sub
+    Private Sub FC2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(1).TitleText = FC2Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(1, FC2Use.SelectedIndex)
+    End Sub
+    Private Sub FC3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(2).TitleText = FC3Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(2, FC3Use.SelectedIndex)
+    End Sub
+    Private Sub FC4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(3).TitleText = FC4Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(3, FC4Use.SelectedIndex)
+    End Sub
+    Private Sub FC5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(4).TitleText = FC5Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(4, FC5Use.SelectedIndex)
+    End Sub
+    Private Sub FC6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(5).TitleText = FC6Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(5, FC6Use.SelectedIndex)
+    End Sub
+    Private Sub FC7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(6).TitleText = FC7Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(6, FC7Use.SelectedIndex)
+    End Sub
+    Private Sub FC8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.FanPWM.Channel(7).TitleText = FC8Use.SelectedItem
+        If OKToWrite = True Then SetPWMUsage(7, FC8Use.SelectedIndex)
+    End Sub
+    Private Sub Sensor1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(0).TitleText = Sensor1Use.SelectedItem
+        ' Sensor usage is sent as the index FindCorrectTempIndex returns for the item text, not as
+        ' the list position.
+        If OKToWrite = True Then SetTempUsage(0, FindCorrectTempIndex(Sensor1Use.SelectedItem))
+    End Sub
+    Private Sub Sensor2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(1).TitleText = Sensor2Use.SelectedItem
+        If OKToWrite = True Then SetTempUsage(1, FindCorrectTempIndex(Sensor2Use.SelectedItem))
+    End Sub
+    Private Sub Sensor3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(2).TitleText = Sensor3Use.SelectedItem
+        If OKToWrite = True Then SetTempUsage(2, FindCorrectTempIndex(Sensor3Use.SelectedItem))
+    End Sub
+    Private Sub Sensor4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(3).TitleText = Sensor4Use.SelectedItem
+        If OKToWrite = True Then SetTempUsage(3, FindCorrectTempIndex(Sensor4Use.SelectedItem))
+    End Sub
+    Private Sub Sensor5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(4).TitleText = Sensor5Use.SelectedItem
+        If OKToWrite = True Then SetTempUsage(4, FindCorrectTempIndex(Sensor5Use.SelectedItem))
+    End Sub
+    Private Sub Sensor6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+        frmPlot.Temperature.Channel(5).TitleText = Sensor6Use.SelectedItem
+        If OKToWrite = True Then SetTempUsage(5, FindCorrectTempIndex(Sensor6Use.SelectedItem))
+    End Sub
+
+End Class
