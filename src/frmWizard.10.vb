@@ -10,7 +10,7 @@ Partial Public Class frmWizard
     ''' enabled, and only if TemperatureDB reports a response. Disabling turns off all eight cells
     ''' regardless. Sensors 11 and 12 follow the same pattern.
     ''' </summary>
-    Private Sub Sensor10Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor10Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor10Enable.CheckedChanged
         If Sensor10Enable.Checked Then
             Sensor10Label1.Enabled = True
             Sensor10Label2.Enabled = True
@@ -75,7 +75,7 @@ Partial Public Class frmWizard
             If OKToWrite = True Then DisableTemp(9)
         End If
     End Sub
-    Private Sub Sensor11Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor11Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor11Enable.CheckedChanged
         If Sensor11Enable.Checked Then
             Sensor11Label1.Enabled = True
             Sensor11Label2.Enabled = True
@@ -136,7 +136,7 @@ Partial Public Class frmWizard
             If OKToWrite = True Then DisableTemp(DSCALE)
         End If
     End Sub
-    Private Sub Sensor12Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor12Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor12Enable.CheckedChanged
         If Sensor12Enable.Checked Then
             Sensor12Label1.Enabled = True
             Sensor12Label2.Enabled = True
@@ -197,7 +197,556 @@ Partial Public Class frmWizard
             If OKToWrite = True Then DisableTemp(11)
         End If
     End Sub
-    Private Sub LogBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor1Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor1Enable.CheckedChanged
+        If Sensor1Enable.Checked Then
+            Sensor1Label1.Enabled = True
+            Sensor1Label2.Enabled = True
+            Sensor1Use.Enabled = True
+            Sensor1TempLimit.Enabled = True
+            Sensor1TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(1).Response) Then
+                GridBoxA8.Enabled = True
+            End If
+
+            If TemperatureDB(1).Response Then frmPlot.Temperature.Channel(0).Visible = True
+            If TemperatureDB(1).Response Then frmPlot.Temperature.Channel(0).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(0)
+        ElseIf Sensor1Enable.Checked = False Then
+            Sensor1Label1.Enabled = False
+            Sensor1Label2.Enabled = False
+            Sensor1Use.Enabled = False
+            Sensor1TempLimit.Enabled = False
+            Sensor1TempLabel.Enabled = False
+            GridBoxA1.Enabled = False
+            GridBoxA2.Enabled = False
+            GridBoxA3.Enabled = False
+            GridBoxA4.Enabled = False
+            GridBoxA5.Enabled = False
+            GridBoxA6.Enabled = False
+            GridBoxA7.Enabled = False
+            GridBoxA8.Enabled = False
+            frmPlot.Temperature.Channel(0).Visible = False
+            frmPlot.Temperature.Channel(0).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(0)
+        End If
+    End Sub
+    Private Sub Sensor2Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor2Enable.CheckedChanged
+        If Sensor2Enable.Checked Then
+            Sensor2Label1.Enabled = True
+            Sensor2Label2.Enabled = True
+            Sensor2Use.Enabled = True
+            Sensor2TempLimit.Enabled = True
+            Sensor2TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(2).Response) Then
+                GridBoxB8.Enabled = True
+            End If
+
+            If TemperatureDB(2).Response Then frmPlot.Temperature.Channel(1).Visible = True
+            If TemperatureDB(2).Response Then frmPlot.Temperature.Channel(1).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(1)
+        ElseIf Sensor2Enable.Checked = False Then
+            Sensor2Label1.Enabled = False
+            Sensor2Label2.Enabled = False
+            Sensor2Use.Enabled = False
+            Sensor2TempLimit.Enabled = False
+            Sensor2TempLabel.Enabled = False
+            GridBoxB1.Enabled = False
+            GridBoxB2.Enabled = False
+            GridBoxB3.Enabled = False
+            GridBoxB4.Enabled = False
+            GridBoxB5.Enabled = False
+            GridBoxB6.Enabled = False
+            GridBoxB7.Enabled = False
+            GridBoxB8.Enabled = False
+            frmPlot.Temperature.Channel(1).Visible = False
+            frmPlot.Temperature.Channel(1).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(1)
+        End If
+    End Sub
+    Private Sub Sensor3Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor3Enable.CheckedChanged
+        If Sensor3Enable.Checked Then
+            Sensor3Label1.Enabled = True
+            Sensor3Label2.Enabled = True
+            Sensor3Use.Enabled = True
+            Sensor3TempLimit.Enabled = True
+            Sensor3TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(3).Response) Then
+                GridBoxC8.Enabled = True
+            End If
+
+            If TemperatureDB(3).Response Then frmPlot.Temperature.Channel(2).Visible = True
+            If TemperatureDB(3).Response Then frmPlot.Temperature.Channel(2).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(2)
+        ElseIf Sensor3Enable.Checked = False Then
+            Sensor3Label1.Enabled = False
+            Sensor3Label2.Enabled = False
+            Sensor3Use.Enabled = False
+            Sensor3TempLimit.Enabled = False
+            Sensor3TempLabel.Enabled = False
+            GridBoxC1.Enabled = False
+            GridBoxC2.Enabled = False
+            GridBoxC3.Enabled = False
+            GridBoxC4.Enabled = False
+            GridBoxC5.Enabled = False
+            GridBoxC6.Enabled = False
+            GridBoxC7.Enabled = False
+            GridBoxC8.Enabled = False
+            frmPlot.Temperature.Channel(2).Visible = False
+            frmPlot.Temperature.Channel(2).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(2)
+        End If
+    End Sub
+    Private Sub Sensor4Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor4Enable.CheckedChanged
+        If Sensor4Enable.Checked Then
+            Sensor4Label1.Enabled = True
+            Sensor4Label2.Enabled = True
+            Sensor4Use.Enabled = True
+            Sensor4TempLimit.Enabled = True
+            Sensor4TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(4).Response) Then
+                GridBoxD8.Enabled = True
+            End If
+
+            If TemperatureDB(4).Response Then frmPlot.Temperature.Channel(3).Visible = True
+            If TemperatureDB(4).Response Then frmPlot.Temperature.Channel(3).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(3)
+        ElseIf Sensor4Enable.Checked = False Then
+            Sensor4Label1.Enabled = False
+            Sensor4Label2.Enabled = False
+            Sensor4Use.Enabled = False
+            Sensor4TempLimit.Enabled = False
+            Sensor4TempLabel.Enabled = False
+            GridBoxD1.Enabled = False
+            GridBoxD2.Enabled = False
+            GridBoxD3.Enabled = False
+            GridBoxD4.Enabled = False
+            GridBoxD5.Enabled = False
+            GridBoxD6.Enabled = False
+            GridBoxD7.Enabled = False
+            GridBoxD8.Enabled = False
+            frmPlot.Temperature.Channel(3).Visible = False
+            frmPlot.Temperature.Channel(3).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(3)
+        End If
+    End Sub
+    Private Sub Sensor5Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor5Enable.CheckedChanged
+        If Sensor5Enable.Checked Then
+            Sensor5Label1.Enabled = True
+            Sensor5Label2.Enabled = True
+            Sensor5Use.Enabled = True
+            Sensor5TempLimit.Enabled = True
+            Sensor5TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(5).Response) Then
+                GridBoxE8.Enabled = True
+            End If
+
+            If TemperatureDB(5).Response Then frmPlot.Temperature.Channel(4).Visible = True
+            If TemperatureDB(5).Response Then frmPlot.Temperature.Channel(4).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(4)
+        ElseIf Sensor5Enable.Checked = False Then
+            Sensor5Label1.Enabled = False
+            Sensor5Label2.Enabled = False
+            Sensor5Use.Enabled = False
+            Sensor5TempLimit.Enabled = False
+            Sensor5TempLabel.Enabled = False
+            GridBoxE1.Enabled = False
+            GridBoxE2.Enabled = False
+            GridBoxE3.Enabled = False
+            GridBoxE4.Enabled = False
+            GridBoxE5.Enabled = False
+            GridBoxE6.Enabled = False
+            GridBoxE7.Enabled = False
+            GridBoxE8.Enabled = False
+            frmPlot.Temperature.Channel(4).Visible = False
+            frmPlot.Temperature.Channel(4).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(4)
+        End If
+    End Sub
+    Private Sub Sensor6Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor6Enable.CheckedChanged
+        If Sensor6Enable.Checked Then
+            Sensor6Label1.Enabled = True
+            Sensor6Label2.Enabled = True
+            Sensor6Use.Enabled = True
+            Sensor6TempLimit.Enabled = True
+            Sensor6TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(6).Response) Then
+                GridBoxF8.Enabled = True
+            End If
+
+            If TemperatureDB(6).Response Then frmPlot.Temperature.Channel(5).Visible = True
+            If TemperatureDB(6).Response Then frmPlot.Temperature.Channel(5).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(5)
+        ElseIf Sensor6Enable.Checked = False Then
+            Sensor6Label1.Enabled = False
+            Sensor6Label2.Enabled = False
+            Sensor6Use.Enabled = False
+            Sensor6TempLimit.Enabled = False
+            Sensor6TempLabel.Enabled = False
+            GridBoxF1.Enabled = False
+            GridBoxF2.Enabled = False
+            GridBoxF3.Enabled = False
+            GridBoxF4.Enabled = False
+            GridBoxF5.Enabled = False
+            GridBoxF6.Enabled = False
+            GridBoxF7.Enabled = False
+            GridBoxF8.Enabled = False
+            frmPlot.Temperature.Channel(5).Visible = False
+            frmPlot.Temperature.Channel(5).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(5)
+        End If
+    End Sub
+    Private Sub Sensor7Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor7Enable.CheckedChanged
+        If Sensor7Enable.Checked Then
+            Sensor7Label1.Enabled = True
+            Sensor7Label2.Enabled = True
+            Sensor7Use.Enabled = True
+            Sensor7TempLimit.Enabled = True
+            Sensor7TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(7).Response) Then
+                GridBoxG8.Enabled = True
+            End If
+
+            If TemperatureDB(7).Response Then frmPlot.Temperature.Channel(6).Visible = True
+            If TemperatureDB(7).Response Then frmPlot.Temperature.Channel(6).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(6)
+        ElseIf Sensor7Enable.Checked = False Then
+            Sensor7Label1.Enabled = False
+            Sensor7Label2.Enabled = False
+            Sensor7Use.Enabled = False
+            Sensor7TempLimit.Enabled = False
+            Sensor7TempLabel.Enabled = False
+            GridBoxG1.Enabled = False
+            GridBoxG2.Enabled = False
+            GridBoxG3.Enabled = False
+            GridBoxG4.Enabled = False
+            GridBoxG5.Enabled = False
+            GridBoxG6.Enabled = False
+            GridBoxG7.Enabled = False
+            GridBoxG8.Enabled = False
+            frmPlot.Temperature.Channel(6).Visible = False
+            frmPlot.Temperature.Channel(6).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(6)
+        End If
+    End Sub
+    Private Sub Sensor8Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor8Enable.CheckedChanged
+        If Sensor8Enable.Checked Then
+            Sensor8Label1.Enabled = True
+            Sensor8Label2.Enabled = True
+            Sensor8Use.Enabled = True
+            Sensor8TempLimit.Enabled = True
+            Sensor8TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(8).Response) Then
+                GridBoxH8.Enabled = True
+            End If
+
+            If TemperatureDB(8).Response Then frmPlot.Temperature.Channel(7).Visible = True
+            If TemperatureDB(8).Response Then frmPlot.Temperature.Channel(7).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(7)
+        ElseIf Sensor8Enable.Checked = False Then
+            Sensor8Label1.Enabled = False
+            Sensor8Label2.Enabled = False
+            Sensor8Use.Enabled = False
+            Sensor8TempLimit.Enabled = False
+            Sensor8TempLabel.Enabled = False
+            GridBoxH1.Enabled = False
+            GridBoxH2.Enabled = False
+            GridBoxH3.Enabled = False
+            GridBoxH4.Enabled = False
+            GridBoxH5.Enabled = False
+            GridBoxH6.Enabled = False
+            GridBoxH7.Enabled = False
+            GridBoxH8.Enabled = False
+            frmPlot.Temperature.Channel(7).Visible = False
+            frmPlot.Temperature.Channel(7).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(7)
+        End If
+    End Sub
+    Private Sub Sensor9Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor9Enable.CheckedChanged
+        If Sensor9Enable.Checked Then
+            Sensor9Label1.Enabled = True
+            Sensor9Label2.Enabled = True
+            Sensor9Use.Enabled = True
+            Sensor9TempLimit.Enabled = True
+            Sensor9TempLabel.Enabled = True
+            If (FC1Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI1.Enabled = True
+            End If
+
+            If (FC2Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI2.Enabled = True
+            End If
+
+            If (FC3Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI3.Enabled = True
+            End If
+
+            If (FC4Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI4.Enabled = True
+            End If
+
+            If (FC5Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI5.Enabled = True
+            End If
+
+            If (FC6Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI6.Enabled = True
+            End If
+
+            If (FC7Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI7.Enabled = True
+            End If
+
+            If (FC8Enable.Checked And TemperatureDB(9).Response) Then
+                GridBoxI8.Enabled = True
+            End If
+
+            If TemperatureDB(9).Response Then frmPlot.Temperature.Channel(8).Visible = True
+            If TemperatureDB(9).Response Then frmPlot.Temperature.Channel(8).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(8)
+        ElseIf Sensor9Enable.Checked = False Then
+            Sensor9Label1.Enabled = False
+            Sensor9Label2.Enabled = False
+            Sensor9Use.Enabled = False
+            Sensor9TempLimit.Enabled = False
+            Sensor9TempLabel.Enabled = False
+            GridBoxI1.Enabled = False
+            GridBoxI2.Enabled = False
+            GridBoxI3.Enabled = False
+            GridBoxI4.Enabled = False
+            GridBoxI5.Enabled = False
+            GridBoxI6.Enabled = False
+            GridBoxI7.Enabled = False
+            GridBoxI8.Enabled = False
+            frmPlot.Temperature.Channel(8).Visible = False
+            frmPlot.Temperature.Channel(8).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(8)
+        End If
+    End Sub
+    Private Sub LogBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LogBrowseButton.Click
 
         Dim Temp As String = Directory.GetCurrentDirectory()
         Dim Temp2 As Array
@@ -225,7 +774,7 @@ Partial Public Class frmWizard
         Directory.SetCurrentDirectory(Temp) 'needed because "GetOpen" changes WD
 
     End Sub
-    Private Sub LogYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub LogYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles LogYN.CheckedChanged
         If LogYN.Checked Then
             LogFile.Enabled = True
             LogBrowseButton.Enabled = True
@@ -234,7 +783,7 @@ Partial Public Class frmWizard
             LogBrowseButton.Enabled = False
         End If
     End Sub
-    Private Sub INIBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub INIBrowseButton_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles INIBrowseButton.Click
         Dim Temp As String = Directory.GetCurrentDirectory()
 
 
@@ -245,7 +794,7 @@ Partial Public Class frmWizard
 
         Directory.SetCurrentDirectory(Temp) 'needed because "GetOpen" changes WD
     End Sub
-    Private Sub INIfileYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub INIfileYN_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles INIfileYN.CheckedChanged
         If INIfileYN.Checked Then
             INIFile.Enabled = True
             INIBrowseButton.Enabled = True
@@ -257,7 +806,7 @@ Partial Public Class frmWizard
             INIFile.Text = ""
         End If
     End Sub
-    Private Sub ScreenSaver_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub ScreenSaver_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ScreenSaver.CheckedChanged
         ' The wizard cannot advance until this box is checked.
         If ScreenSaver.Checked Then
             NextButton.Enabled = True
@@ -538,7 +1087,7 @@ exitsub:
             Next i
         Next k
     End Sub
-    Private Sub Fan1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan1Use.SelectedIndexChanged
         ' Chart channels are 0-based, so Fan1 is channel 0. The title updates even when OKToWrite
         ' is False.
         frmPlot.FanRPM.Channel(0).TitleText = Fan1Use.SelectedItem
@@ -546,89 +1095,89 @@ exitsub:
         ' has to match the device codes.
         If OKToWrite = True Then SetFanUsage(0, Fan1Use.SelectedIndex)
     End Sub
-    Private Sub Fan2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan2Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(1).TitleText = Fan2Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(1, Fan2Use.SelectedIndex)
     End Sub
-    Private Sub Fan3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan3Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(2).TitleText = Fan3Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(2, Fan3Use.SelectedIndex)
     End Sub
-    Private Sub Fan4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan4Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(3).TitleText = Fan4Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(3, Fan4Use.SelectedIndex)
     End Sub
-    Private Sub Fan5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan5Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(4).TitleText = Fan5Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(4, Fan5Use.SelectedIndex)
     End Sub
-    Private Sub Fan6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan6Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(5).TitleText = Fan6Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(5, Fan6Use.SelectedIndex)
     End Sub
-    Private Sub Fan7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan7Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(6).TitleText = Fan7Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(6, Fan7Use.SelectedIndex)
     End Sub
-    Private Sub Fan8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Fan8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Fan8Use.SelectedIndexChanged
         frmPlot.FanRPM.Channel(7).TitleText = Fan8Use.SelectedItem
         If OKToWrite = True Then SetFanUsage(7, Fan8Use.SelectedIndex)
     End Sub
-    Private Sub FC1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC1Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(0).TitleText = FC1Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(0, FC1Use.SelectedIndex)
     End Sub
-    Private Sub FC2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC2Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(1).TitleText = FC2Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(1, FC2Use.SelectedIndex)
     End Sub
-    Private Sub FC3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC3Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(2).TitleText = FC3Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(2, FC3Use.SelectedIndex)
     End Sub
-    Private Sub FC4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC4Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(3).TitleText = FC4Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(3, FC4Use.SelectedIndex)
     End Sub
-    Private Sub FC5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC5Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(4).TitleText = FC5Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(4, FC5Use.SelectedIndex)
     End Sub
-    Private Sub FC6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC6Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(5).TitleText = FC6Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(5, FC6Use.SelectedIndex)
     End Sub
-    Private Sub FC7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC7Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC7Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(6).TitleText = FC7Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(6, FC7Use.SelectedIndex)
     End Sub
-    Private Sub FC8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub FC8Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles FC8Use.SelectedIndexChanged
         frmPlot.FanPWM.Channel(7).TitleText = FC8Use.SelectedItem
         If OKToWrite = True Then SetPWMUsage(7, FC8Use.SelectedIndex)
     End Sub
-    Private Sub Sensor1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor1Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor1Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(0).TitleText = Sensor1Use.SelectedItem
         ' Sensor usage is sent as the index FindCorrectTempIndex returns for the item text, not as
         ' the list position.
         If OKToWrite = True Then SetTempUsage(0, FindCorrectTempIndex(Sensor1Use.SelectedItem))
     End Sub
-    Private Sub Sensor2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor2Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor2Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(1).TitleText = Sensor2Use.SelectedItem
         If OKToWrite = True Then SetTempUsage(1, FindCorrectTempIndex(Sensor2Use.SelectedItem))
     End Sub
-    Private Sub Sensor3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor3Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor3Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(2).TitleText = Sensor3Use.SelectedItem
         If OKToWrite = True Then SetTempUsage(2, FindCorrectTempIndex(Sensor3Use.SelectedItem))
     End Sub
-    Private Sub Sensor4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor4Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor4Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(3).TitleText = Sensor4Use.SelectedItem
         If OKToWrite = True Then SetTempUsage(3, FindCorrectTempIndex(Sensor4Use.SelectedItem))
     End Sub
-    Private Sub Sensor5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor5Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor5Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(4).TitleText = Sensor5Use.SelectedItem
         If OKToWrite = True Then SetTempUsage(4, FindCorrectTempIndex(Sensor5Use.SelectedItem))
     End Sub
-    Private Sub Sensor6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
+    Private Sub Sensor6Use_SelectedIndexChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor6Use.SelectedIndexChanged
         frmPlot.Temperature.Channel(5).TitleText = Sensor6Use.SelectedItem
         If OKToWrite = True Then SetTempUsage(5, FindCorrectTempIndex(Sensor6Use.SelectedItem))
     End Sub

@@ -7,19 +7,6 @@ Partial Public Class frmWizard
 
 #Region " Global Variables "
 
-#Region " DLL Calls to QstTune.dll "
-    ''' <summary>
-    ''' The Index argument of these three calls is zero-based: sensor or fan N is sent as N-1.
-    ''' </summary>
-    <DllImport("QstTune.dll", EntryPoint:="SetTempUsage", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function SetTempUsage(ByVal Index As Integer, ByVal Usage As Integer) As Boolean
-    End Function
-
-    <DllImport("QstTune.dll", EntryPoint:="SetTempLimit", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function SetTempLimit(ByVal Index As Integer, ByVal Limit As Single) As Boolean
-    End Function
-
-    <DllImport("QstTune.dll", EntryPoint:="SetPWMFrequency", ExactSpelling:=True, CharSet:=CharSet.Ansi, SetLastError:=True)> Private Shared Function SetPWMFrequency(ByVal Index As Integer, ByVal Freq As Integer) As Boolean
-    End Function
-#End Region
 
 #End Region
 
@@ -31,7 +18,7 @@ Partial Public Class frmWizard
     ''' Sensor N drives plot channel N-1 and driver index N-1. The plot title changes even when
     ''' OKToWrite is False; only the driver write is gated.
     ''' </summary>
-    Private Sub Sensor7Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor7Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor7Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(6).TitleText = Sensor7Use.SelectedItem
 
@@ -40,7 +27,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Sensor8Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor8Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor8Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(7).TitleText = Sensor8Use.SelectedItem
 
@@ -49,7 +36,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Sensor9Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor9Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor9Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(8).TitleText = Sensor9Use.SelectedItem
 
@@ -58,7 +45,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Sensor10Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor10Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor10Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(9).TitleText = Sensor10Use.SelectedItem
 
@@ -67,7 +54,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Sensor11Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor11Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor11Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(10).TitleText = Sensor11Use.SelectedItem
 
@@ -76,7 +63,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Sensor12Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Sensor12Use_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor12Use.SelectedIndexChanged
 
         frmPlot.Temperature.Channel(11).TitleText = Sensor12Use.SelectedItem
 
@@ -89,7 +76,9 @@ Partial Public Class frmWizard
     ''' This GotFocus handler is shared by all twelve limit boxes. ContainsFocus picks the box being
     ''' entered, and OldText keeps its text in case the new value is rejected.
     ''' </summary>
-    Private Sub TempLimit_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TempLimit_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor1TempLimit.GotFocus, Sensor2TempLimit.GotFocus, Sensor3TempLimit.GotFocus, Sensor4TempLimit.GotFocus, Sensor5TempLimit.GotFocus, _
+            Sensor6TempLimit.GotFocus, Sensor7TempLimit.GotFocus, Sensor8TempLimit.GotFocus, Sensor9TempLimit.GotFocus, Sensor10TempLimit.GotFocus, _
+            Sensor11TempLimit.GotFocus, Sensor12TempLimit.GotFocus
         If Sensor1TempLimit.ContainsFocus = True Then
             CurrentTempBox = 1
             OldText = Sensor1TempLimit.Text
@@ -155,7 +144,9 @@ Partial Public Class frmWizard
     ''' This relies on CurrentTempBox and OldText set by TempLimit_GotFocus for the same box.
     ''' Validation runs against the box recorded there, not against sender.
     ''' </summary>
-    Private Sub TempLimit_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TempLimit_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor1TempLimit.LostFocus, Sensor2TempLimit.LostFocus, Sensor3TempLimit.LostFocus, Sensor4TempLimit.LostFocus, Sensor5TempLimit.LostFocus, _
+            Sensor6TempLimit.LostFocus, Sensor7TempLimit.LostFocus, Sensor8TempLimit.LostFocus, Sensor9TempLimit.LostFocus, Sensor10TempLimit.LostFocus, _
+            Sensor11TempLimit.LostFocus, Sensor12TempLimit.LostFocus
         Dim NewText As String
         Dim PassMin As Single
         Dim PassMax As Single
@@ -266,7 +257,9 @@ Partial Public Class frmWizard
         Fired = False
     End Sub
 
-    Private Sub TempLimit_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub TempLimit_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Sensor1TempLimit.KeyPress, Sensor2TempLimit.KeyPress, Sensor3TempLimit.KeyPress, Sensor4TempLimit.KeyPress, Sensor5TempLimit.KeyPress, _
+            Sensor6TempLimit.KeyPress, Sensor7TempLimit.KeyPress, Sensor8TempLimit.KeyPress, Sensor9TempLimit.KeyPress, Sensor10TempLimit.KeyPress, _
+            Sensor11TempLimit.KeyPress, Sensor12TempLimit.KeyPress
         ' Any keystroke clears Fired, so a value typed after a rejection is always validated on
         ' the next LostFocus.
         Fired = False
@@ -281,11 +274,11 @@ Partial Public Class frmWizard
     ''' OldText is the same field the limit boxes use, so it is overwritten whenever focus enters
     ''' any of them.
     ''' </summary>
-    Private Sub TAmbient_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TAmbient_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TAmbient.GotFocus
         OldText = TAmbient.Text
     End Sub
 
-    Private Sub TAmbient_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TAmbient_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TAmbient.LostFocus
         Dim NewText As String
         Dim PassMin As Single
         Dim PassMax As Single
@@ -300,12 +293,8 @@ Partial Public Class frmWizard
             PassText = Val(TAmbient.Text)
             ' The ambient value is checked against 10 to 60, not the 0 to 130 used for sensor
             ' limits.
-            If CheckBoxData(PassText, PassMin, PassMax) = True Then
-                If OKToWrite = True Then
-                    SetTempLimit(CurrentTempBox - 1, PassText)
-                End If
-                TemperatureDB(CurrentTempBox).TemperatureLimit = PassText
-            Else
+            ' The accepted ambient stays in TAmbient.Text, where CalculateWeightings reads it.
+            If CheckBoxData(PassText, PassMin, PassMax) = False Then
                 Fired = True
                 NewText = OldText
                 MsgBox("New Temperature value is invalid." & vbCr & vbCr & "Expecting a temperature between " & PassMin & _
@@ -325,7 +314,7 @@ Partial Public Class frmWizard
 #End Region
 
 #Region " Tips - Fan Signal Frequency "
-    Private Sub Fan1SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan1SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan1SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             ' The listed text maps to a code, not to the number itself: "10" sends 0, "23" 1, "38"
             ' 2, "62" 3 and "94" 4. Any other item sends nothing. Fan N uses driver index N-1.
@@ -347,7 +336,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan2SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan2SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan2SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan2SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(1, 0)
@@ -367,7 +356,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan3SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan3SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan3SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan3SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(2, 0)
@@ -387,7 +376,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan4SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan4SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan4SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan4SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(3, 0)
@@ -407,7 +396,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan5SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan5SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan5SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan5SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(4, 0)
@@ -427,7 +416,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan6SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan6SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan6SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan6SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(5, 0)
@@ -447,7 +436,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan7SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan7SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan7SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan7SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(6, 0)
@@ -467,7 +456,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub Fan8SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Fan8SigFreq_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan8SigFreq.SelectedIndexChanged
         If OKToWrite = True Then
             If Fan8SigFreq.SelectedItem = "10" Then
                 SetPWMFrequency(7, 0)
@@ -489,7 +478,7 @@ Partial Public Class frmWizard
 #End Region
 
 #Region " Form Events - Tips "
-    Private Sub DTSYN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DTSYN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTSYN.CheckedChanged
         If DTSYN.Checked = True Then
             DTSTune = True
             DTSLabel.Visible = True
@@ -529,7 +518,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub DTSiniYN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DTSiniYN_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTSiniYN.CheckedChanged
         If DTSiniYN.Checked = True Then
             DTSPath.Enabled = True
             DTSBrowse.Enabled = True
@@ -542,7 +531,7 @@ Partial Public Class frmWizard
         End If
     End Sub
 
-    Private Sub DTSBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DTSBrowse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTSBrowse.Click
         Dim WD As String
 
         ' OpenFileDialog can change the process working directory when a file is picked. The
@@ -560,7 +549,10 @@ Partial Public Class frmWizard
     ''' CurrentDtsBox runs 1 to 7. OldText is shared with every other box on the form, so it always
     ''' holds the text of the box entered last.
     ''' </summary>
-    Private Sub DTS_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub DTS_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DTSPsi1.GotFocus, DTSPsi2.GotFocus, DTSPsi3.GotFocus, DTSPsi4.GotFocus, DTSPsi5.GotFocus, _
+            DTSPsi6.GotFocus, DTSRPM1.GotFocus, DTSRPM2.GotFocus, DTSRPM3.GotFocus, DTSRPM4.GotFocus, _
+            DTSRPM5.GotFocus, DTSRPM6.GotFocus, DTSIntTc.GotFocus, DTSIntNeg1.GotFocus, DTSSlopeTc.GotFocus, _
+            DTSSlopeNeg1.GotFocus, DTSMaxAmbTemp.GotFocus, TempCorrSlope.GotFocus, TempCorrOffset.GotFocus
         If DTSPsi1.ContainsFocus = True Then '(DTS Psi1)
             CurrentPsiBox = 1
             OldText = DTSPsi1.Text
@@ -631,11 +623,11 @@ Partial Public Class frmWizard
         End If
         If TempCorrSlope.ContainsFocus = True Then '(DTS Comment:Correlation Slope)
             CurrentDtsBox = 6
-            OldText = TempCorrOffset.Text
+            OldText = TempCorrSlope.Text
         End If
         If TempCorrOffset.ContainsFocus = True Then '(DTS Comment:Correlation Offset)
             CurrentDtsBox = 7
-            OldText = TempCorrSlope.Text
+            OldText = TempCorrOffset.Text
         End If
     End Sub
 #End Region

@@ -6,43 +6,6 @@ Partial Public Class frmWizard
     'Screen Saver
     'lines
 
-    '============================================================================
-    'Windows API headers needed for this form
-    '============================================================================
-#Region "Win32 Headers"
-
-    '============================================================================
-    'MaxPWM
-    '============================================================================
-    Public Declare Function SetPWMAuto Lib "QstTune.dll" Alias "SetPWMAuto" (ByVal Index As Int32) As Boolean
-    ''' <summary>
-    ''' Driver channels are 0-based while the form counts fans from 1, so every call passes Fan - 1
-    ''' or Index - 1.
-    ''' </summary>
-    Public Declare Function SetPWMDuty Lib "QstTune.dll" Alias "SetPWMDuty" (ByVal Index As Int32, ByVal Usage As Single) As Boolean
-
-#End Region
-
-    '============================================================================
-    'Logging Headers
-    '============================================================================
-    ' Logging
-    Private Declare Function PutConfig Lib "QstTune.dll" Alias "PutConfig" () As Boolean
-    Private Declare Function NeedUpdate Lib "QstTune.dll" Alias "NeedUpdate" () As Boolean
-    Private Declare Function NeedWrite Lib "QstTune.dll" Alias "NeedWrite" () As Boolean
-    Private Declare Function WriteConfig Lib "QstTune.dll" Alias "WriteConfig" (ByRef INIFile As String) As Boolean
-    Private Declare Function StopMaxPower Lib "QstTune.dll" Alias "StopMaxPower" () As Boolean
-    Private Declare Function SetPWMWeighting Lib "QstTune.dll" Alias "SetPWMWeighting" (ByVal Index As Int32, ByVal Temp As Int32, ByVal Weight As Single) As Boolean
-    Private Declare Function BeginLogging Lib "QstTune.dll" Alias "BeginLogging" (ByRef LogFile As String, ByVal Append As Boolean, ByVal Rate As Int32) As Boolean
-    Private Declare Function EndLogging Lib "QstTune.dll" Alias "EndLogging" () As Boolean
-    Private Declare Function IsMaxPower Lib "QstTune.dll" Alias "IsMaxPower" () As Boolean
-    Private Declare Function IsLogging Lib "QstTune.dll" Alias "IsLogging" () As Boolean
-    Private Declare Function TuningComplete Lib "QstTune.dll" Alias "TuningComplete" () As Boolean
-    Private Declare Function DtsLoaded Lib "QstTune.dll" Alias "DtsLoaded" () As Boolean
-    Private Declare Function PutDtsConfig Lib "QstTune.dll" Alias "PutDtsConfig" () As Boolean
-    Private Declare Function NeedDtsUpdate Lib "QstTune.dll" Alias "NeedDtsUpdate" () As Boolean
-    Private Declare Function WriteDtsConfig Lib "QstTune.dll" Alias "WriteDtsConfig" (ByRef INIFile As String) As Boolean
-    Private Declare Function NeedDtsWrite Lib "QstTune.dll" Alias "NeedDtsWrite" () As Boolean
 
     '============================================================================
     'User-Defined Subs
@@ -52,7 +15,7 @@ Partial Public Class frmWizard
     '============================================================================
     'Make sure that things are cleaned-up reasonably when closing the WIZARD!
     '============================================================================
-    Private Sub FinishButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FinishButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FinishButton.Click
         ' KillMe ends the program, so nothing placed after this call would run.
         KillMe()
     End Sub
@@ -162,7 +125,7 @@ Partial Public Class frmWizard
 #Region "Calculate Weight Button"
     '============================================================================
     '
-    Private Sub CalculateWeights_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub CalculateWeights_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CalculateButton.Click
         '============================================================================
         '
         Dim Fan As Integer

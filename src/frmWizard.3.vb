@@ -3,20 +3,10 @@ Option Explicit On
 Partial Public Class frmWizard
     Inherits System.Windows.Forms.Form
 
-    'QstTune.dll
-    Private Declare Function PutConfig Lib "QstTune.dll" () As Boolean
-    Private Declare Function NeedUpdate Lib "QstTune.dll" () As Boolean
-    Private Declare Function StopMaxPower Lib "QstTune.dll" () As Boolean
-    Public Declare Function SetPWMAuto Lib "QstTune.dll" (ByVal Index As Integer) As Boolean
-    Private Declare Function BeginLogging Lib "QstTune.dll" (ByRef LogFile As String, ByVal Append As Boolean, ByVal Rate As Integer) As Boolean
-    Private Declare Function EndLogging Lib "QstTune.dll" () As Boolean
-    Private Declare Function StartMaxPower Lib "QstTune.dll" (ByVal Power As Integer) As Boolean
-    Private Declare Function DtsActive Lib "QstTune.dll" () As Boolean
-    Private Declare Function DisableDts Lib "QstTune.dll" () As Boolean
 
     Private Sub TestGains_Click( _
         ByVal sender As System.Object, _
-        ByVal e As System.EventArgs)
+        ByVal e As System.EventArgs) Handles TestGains.Click
 
         Dim Index As Integer
         Dim BracketMax, LimitMax As Single

@@ -18,7 +18,7 @@ Partial Public Class frmWizard
     ''' and its start is marked with a plot cursor at PointCounter. Overshoot is taken from passes 1
     ''' and 3. Average RPM and the throttle count are taken from cursor 1.
     ''' </summary>
-    Private Sub TestDTSGains_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub TestDTSGains_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TestDTSGains.Click
         Dim Cycle As Integer
         Dim X As Integer
         Dim PeakRPMOvershoot As Single

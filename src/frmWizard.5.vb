@@ -9,19 +9,6 @@ Partial Public Class frmWizard
 
     'Defines
 
-    ''' <summary>
-    ''' The DLL counts sensors and fans from 0, while TemperatureDB and the numbered controls count
-    ''' from 1, so sensor n reads DLL index n - 1.
-    ''' </summary>
-    Private Declare Function GetFanUsage Lib "QstTune.dll" (ByVal Index As Int32) As Int32
-    ''' <summary>
-    ''' A return of -1000 here (and from GetFanReading) means the device has no reading; callers
-    ''' test for exactly that value.
-    ''' </summary>
-    Private Declare Function GetTempLimit Lib "QstTune.dll" (ByVal Index As Int32) As Single
-    Private Declare Function GetPWMWeighting Lib "QstTune.dll" (ByVal Index As Int32, ByVal TempIndex As Int32) As Single
-    Private Declare Function GetFanReading Lib "QstTune.dll" (ByVal Index As Int32) As Single
-    Private Declare Function GetCPUTcontrol Lib "QstTune.dll" () As Single
 
     ''' <summary>
     ''' Returns 1 when every watched temperature and PWM has settled, 2 when the 720 s deadline

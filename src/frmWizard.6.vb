@@ -172,7 +172,7 @@ Partial Public Class frmWizard
 
     End Sub
 
-    Private Sub VPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub VPaint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox1.Paint
 
         'Draws the "meter" line for the Tune page
         Dim Font1 As New Font("Microsoft Sans Serif", 12)
@@ -218,7 +218,7 @@ Partial Public Class frmWizard
 
     End Sub
 
-    Private Sub VPaintDTS(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub VPaintDTS(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles GroupBox4.Paint
 
         'Draws the "meter" line for the Tune page
         Dim Font1 As New Font("Microsoft Sans Serif", 12)
@@ -263,13 +263,13 @@ Partial Public Class frmWizard
 
     End Sub
 
-    Private Sub FadeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub FadeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FadeTimer.Tick
 
         TimerCount = TimerCount + DSCALE
 
     End Sub
 
-    Private Sub PlotSampleTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub PlotSampleTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PlotSampleTimer.Tick
 
         'Reads the system state for plotting - different from Read() sub due to plotting requirements
 

@@ -4,15 +4,6 @@ Partial Public Class frmWizard
 #Region "Data Structures"
 
 
-#Region "Function and Sub Declarations"
-    Private Declare Function StopMaxPower Lib "QstTune.dll" () As Boolean
-    Declare Function SetPWMAuto Lib "QstTune.dll" (ByVal Index As Integer) As Boolean
-    Declare Function SetPWMDuty Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Single) As Boolean
-    Private Declare Function EndLogging Lib "QstTune.dll" () As Boolean
-    Private Declare Function GetCPUTthrottle Lib "QstTune.dll" () As Single
-
-
-#End Region
 
 #Region "Custom Functions"
     ''' <summary>
@@ -382,9 +373,9 @@ Partial Public Class frmWizard
             BoxData = Replace(BoxData, "%", String.Empty)
         End If
         Dim Value As Single
-        ' Only whole numbers pass, so "12.5" or an empty box is rejected; both limits are
+        ' Decimals and thousands separators pass, an empty box is rejected; both limits are
         ' inclusive. Any "%" is stripped first, so "50%" is checked as 50.
-        Dim Valid As Boolean = Integer.TryParse(BoxData, Value)
+        Dim Valid As Boolean = Single.TryParse(BoxData, Value)
         If Valid Then
             If Value >= LowerLimit And Value <= UpperLimit Then
                 Return True
@@ -573,7 +564,7 @@ Partial Public Class frmWizard
         Next
     End Sub
 
-    Private Sub frmMain_closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub frmMain_closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         KillMe()
     End Sub
 #End Region

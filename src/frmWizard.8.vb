@@ -230,11 +230,12 @@ Partial Public Class frmWizard
 
   End Function
 
-  Private Sub FanMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub FanMode_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Fan1Mode.SelectedIndexChanged, Fan2Mode.SelectedIndexChanged, Fan3Mode.SelectedIndexChanged, Fan4Mode.SelectedIndexChanged, Fan5Mode.SelectedIndexChanged, _
+            Fan6Mode.SelectedIndexChanged, Fan7Mode.SelectedIndexChanged, Fan8Mode.SelectedIndexChanged
     SetFanModeDC()
   End Sub
 
-  Private Sub WeightingUnits_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub WeightingUnits_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles WeightingUnits.SelectedIndexChanged
     ' Everything is disabled first so that only the first FCCount fans get enabled below. Boxes
     ' past the fan count stay disabled.
     FanWeight1.Enabled = False
@@ -384,7 +385,8 @@ Partial Public Class frmWizard
 
   End Sub
 
-  Private Sub FanWeight_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub FanWeight_GotFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FanWeight1.GotFocus, FanWeight2.GotFocus, FanWeight3.GotFocus, FanWeight4.GotFocus, FanWeight5.GotFocus, _
+            FanWeight6.GotFocus, FanWeight7.GotFocus, FanWeight8.GotFocus
     ' ContainsFocus, not sender, decides which box is current. The index and text saved here are
     ' what LostFocus checks and restores.
     If FanWeight1.ContainsFocus = True Then
@@ -426,7 +428,8 @@ Partial Public Class frmWizard
   ''' take focus from the box and raise LostFocus again. The next LostFocus only clears the flag, so
   ''' the message shows once per bad entry.
   ''' </summary>
-  Private Sub FanWeight_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub FanWeight_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FanWeight1.LostFocus, FanWeight2.LostFocus, FanWeight3.LostFocus, FanWeight4.LostFocus, FanWeight5.LostFocus, _
+            FanWeight6.LostFocus, FanWeight7.LostFocus, FanWeight8.LostFocus
     If Fired = True Then
       Fired = False
       Exit Sub
@@ -493,7 +496,8 @@ Partial Public Class frmWizard
 
   End Sub
 
-  Private Sub FanWeight_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+  Private Sub FanWeight_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles FanWeight1.KeyPress, FanWeight2.KeyPress, FanWeight3.KeyPress, FanWeight4.KeyPress, FanWeight5.KeyPress, _
+            FanWeight6.KeyPress, FanWeight7.KeyPress, FanWeight8.KeyPress
 
     ' A new keystroke means a new edit, so the next LostFocus validates again even if a skip was
     ' pending.
@@ -506,7 +510,10 @@ Partial Public Class frmWizard
 
   End Sub
 
-  Private Sub Gain_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+  Private Sub Gain_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Gain11.CheckedChanged, Gain12.CheckedChanged, Gain13.CheckedChanged, Gain14.CheckedChanged, Gain21.CheckedChanged, _
+            Gain22.CheckedChanged, Gain23.CheckedChanged, Gain24.CheckedChanged, Gain31.CheckedChanged, Gain32.CheckedChanged, _
+            Gain33.CheckedChanged, Gain34.CheckedChanged, Gain41.CheckedChanged, Gain42.CheckedChanged, Gain43.CheckedChanged, _
+            Gain44.CheckedChanged
     ' Gain rows share P and I, and the second digit picks one of four D steps. Only the first
     ' checked button counts.
     If Gain11.Checked = True Then

@@ -523,6 +523,594 @@ DTSGain44.CheckedChanged
         End If
     End Sub
 
+    ''' <summary>
+    ''' Same rules as fan 2, using column 3 of the grid boxes and chart channel 2.
+    ''' </summary>
+    Private Sub FC3Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC3Enable.CheckedChanged
+        If (FC3Enable.Checked = True) Then
+
+            FC3Label4.Enabled = True
+            FC3Use.Enabled = True
+            Fan3Mode.Enabled = True
+            Fan3MinDC.Enabled = True
+            Fan3MaxDC.Enabled = True
+            Fan3SigFreq.Enabled = True
+            Fan3Label2.Enabled = True
+            Fan3Label3.Enabled = True
+            FC3Label1.Enabled = True
+            FC3Label2.Enabled = True
+            FC3Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA3.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB3.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC3.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD3.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE3.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF3.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG3.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH3.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI3.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ3.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK3.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL3.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(2).Visible = True
+            frmPlot.FanRPM.Channel(2).Visible = True
+            frmPlot.FanPWM.Channel(2).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(2).VisibleInLegend = True
+
+        ElseIf (FC3Enable.Checked = False) Then
+            FC3Label1.Enabled = False
+            FC3Label2.Enabled = False
+            FC3Label3.Enabled = False
+            FC3Label4.Enabled = False
+            FC3Use.Enabled = False
+            Fan3Mode.Enabled = False
+            Fan3OnDC.Enabled = False
+            Fan3MinDC.Enabled = False
+            Fan3MaxDC.Enabled = False
+            Fan3SigFreq.Enabled = False
+            Fan3Label2.Enabled = False
+            FanWeight3.Enabled = False
+            Fan3Label3.Enabled = False
+            GridBoxA3.Enabled = False
+            GridBoxB3.Enabled = False
+            GridBoxC3.Enabled = False
+            GridBoxD3.Enabled = False
+            GridBoxE3.Enabled = False
+            GridBoxF3.Enabled = False
+            GridBoxG3.Enabled = False
+            GridBoxH3.Enabled = False
+            GridBoxI3.Enabled = False
+            GridBoxJ3.Enabled = False
+            GridBoxK3.Enabled = False
+            GridBoxL3.Enabled = False
+            frmPlot.FanPWM.Channel(2).Visible = False
+            frmPlot.FanRPM.Channel(2).Visible = False
+            frmPlot.FanPWM.Channel(2).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(2).VisibleInLegend = False
+
+        End If
+        If (FC3Enable.Checked = True And Fan3Mode.SelectedItem = "Off") Then
+            Fan3OnDC.Enabled = True
+        End If
+        If (FC3Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight3.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same rules as fan 2, using column 4 of the grid boxes and chart channel 3.
+    ''' </summary>
+    Private Sub FC4Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC4Enable.CheckedChanged
+        If (FC4Enable.Checked = True) Then
+
+            FC4Label4.Enabled = True
+            FC4Use.Enabled = True
+            Fan4Mode.Enabled = True
+            Fan4MinDC.Enabled = True
+            Fan4MaxDC.Enabled = True
+            Fan4SigFreq.Enabled = True
+            Fan4Label2.Enabled = True
+            Fan4Label3.Enabled = True
+            FC4Label1.Enabled = True
+            FC4Label2.Enabled = True
+            FC4Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA4.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB4.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC4.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD4.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE4.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF4.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG4.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH4.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI4.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ4.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK4.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL4.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(3).Visible = True
+            frmPlot.FanRPM.Channel(3).Visible = True
+            frmPlot.FanPWM.Channel(3).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(3).VisibleInLegend = True
+
+        ElseIf (FC4Enable.Checked = False) Then
+            FC4Label1.Enabled = False
+            FC4Label2.Enabled = False
+            FC4Label3.Enabled = False
+            FC4Label4.Enabled = False
+            FC4Use.Enabled = False
+            Fan4Mode.Enabled = False
+            Fan4OnDC.Enabled = False
+            Fan4MinDC.Enabled = False
+            Fan4MaxDC.Enabled = False
+            Fan4SigFreq.Enabled = False
+            Fan4Label2.Enabled = False
+            FanWeight4.Enabled = False
+            Fan4Label3.Enabled = False
+            GridBoxA4.Enabled = False
+            GridBoxB4.Enabled = False
+            GridBoxC4.Enabled = False
+            GridBoxD4.Enabled = False
+            GridBoxE4.Enabled = False
+            GridBoxF4.Enabled = False
+            GridBoxG4.Enabled = False
+            GridBoxH4.Enabled = False
+            GridBoxI4.Enabled = False
+            GridBoxJ4.Enabled = False
+            GridBoxK4.Enabled = False
+            GridBoxL4.Enabled = False
+            frmPlot.FanPWM.Channel(3).Visible = False
+            frmPlot.FanRPM.Channel(3).Visible = False
+            frmPlot.FanPWM.Channel(3).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(3).VisibleInLegend = False
+
+        End If
+        If (FC4Enable.Checked = True And Fan4Mode.SelectedItem = "Off") Then
+            Fan4OnDC.Enabled = True
+        End If
+        If (FC4Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight4.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same rules as fan 2, using column 5 of the grid boxes and chart channel 4.
+    ''' </summary>
+    Private Sub FC5Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC5Enable.CheckedChanged
+        If (FC5Enable.Checked = True) Then
+
+            FC5Label4.Enabled = True
+            FC5Use.Enabled = True
+            Fan5Mode.Enabled = True
+            Fan5MinDC.Enabled = True
+            Fan5MaxDC.Enabled = True
+            Fan5SigFreq.Enabled = True
+            Fan5Label2.Enabled = True
+            Fan5Label3.Enabled = True
+            FC5Label1.Enabled = True
+            FC5Label2.Enabled = True
+            FC5Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA5.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB5.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC5.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD5.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE5.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF5.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG5.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH5.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI5.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ5.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK5.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL5.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(4).Visible = True
+            frmPlot.FanRPM.Channel(4).Visible = True
+            frmPlot.FanPWM.Channel(4).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(4).VisibleInLegend = True
+
+        ElseIf (FC5Enable.Checked = False) Then
+            FC5Label1.Enabled = False
+            FC5Label2.Enabled = False
+            FC5Label3.Enabled = False
+            FC5Label4.Enabled = False
+            FC5Use.Enabled = False
+            Fan5Mode.Enabled = False
+            Fan5OnDC.Enabled = False
+            Fan5MinDC.Enabled = False
+            Fan5MaxDC.Enabled = False
+            Fan5SigFreq.Enabled = False
+            Fan5Label2.Enabled = False
+            FanWeight5.Enabled = False
+            Fan5Label3.Enabled = False
+            GridBoxA5.Enabled = False
+            GridBoxB5.Enabled = False
+            GridBoxC5.Enabled = False
+            GridBoxD5.Enabled = False
+            GridBoxE5.Enabled = False
+            GridBoxF5.Enabled = False
+            GridBoxG5.Enabled = False
+            GridBoxH5.Enabled = False
+            GridBoxI5.Enabled = False
+            GridBoxJ5.Enabled = False
+            GridBoxK5.Enabled = False
+            GridBoxL5.Enabled = False
+            frmPlot.FanPWM.Channel(4).Visible = False
+            frmPlot.FanRPM.Channel(4).Visible = False
+            frmPlot.FanPWM.Channel(4).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(4).VisibleInLegend = False
+
+        End If
+        If (FC5Enable.Checked = True And Fan5Mode.SelectedItem = "Off") Then
+            Fan5OnDC.Enabled = True
+        End If
+        If (FC5Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight5.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same rules as fan 2, using column 6 of the grid boxes and chart channel 5.
+    ''' </summary>
+    Private Sub FC6Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC6Enable.CheckedChanged
+        If (FC6Enable.Checked = True) Then
+
+            FC6Label4.Enabled = True
+            FC6Use.Enabled = True
+            Fan6Mode.Enabled = True
+            Fan6MinDC.Enabled = True
+            Fan6MaxDC.Enabled = True
+            Fan6SigFreq.Enabled = True
+            Fan6Label2.Enabled = True
+            Fan6Label3.Enabled = True
+            FC6Label1.Enabled = True
+            FC6Label2.Enabled = True
+            FC6Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA6.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB6.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC6.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD6.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE6.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF6.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG6.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH6.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI6.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ6.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK6.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL6.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(5).Visible = True
+            frmPlot.FanRPM.Channel(5).Visible = True
+            frmPlot.FanPWM.Channel(5).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(5).VisibleInLegend = True
+
+        ElseIf (FC6Enable.Checked = False) Then
+            FC6Label1.Enabled = False
+            FC6Label2.Enabled = False
+            FC6Label3.Enabled = False
+            FC6Label4.Enabled = False
+            FC6Use.Enabled = False
+            Fan6Mode.Enabled = False
+            Fan6OnDC.Enabled = False
+            Fan6MinDC.Enabled = False
+            Fan6MaxDC.Enabled = False
+            Fan6SigFreq.Enabled = False
+            Fan6Label2.Enabled = False
+            FanWeight6.Enabled = False
+            Fan6Label3.Enabled = False
+            GridBoxA6.Enabled = False
+            GridBoxB6.Enabled = False
+            GridBoxC6.Enabled = False
+            GridBoxD6.Enabled = False
+            GridBoxE6.Enabled = False
+            GridBoxF6.Enabled = False
+            GridBoxG6.Enabled = False
+            GridBoxH6.Enabled = False
+            GridBoxI6.Enabled = False
+            GridBoxJ6.Enabled = False
+            GridBoxK6.Enabled = False
+            GridBoxL6.Enabled = False
+            frmPlot.FanPWM.Channel(5).Visible = False
+            frmPlot.FanRPM.Channel(5).Visible = False
+            frmPlot.FanPWM.Channel(5).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(5).VisibleInLegend = False
+
+        End If
+        If (FC6Enable.Checked = True And Fan6Mode.SelectedItem = "Off") Then
+            Fan6OnDC.Enabled = True
+        End If
+        If (FC6Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight6.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same rules as fan 2, using column 7 of the grid boxes and chart channel 6.
+    ''' </summary>
+    Private Sub FC7Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC7Enable.CheckedChanged
+        If (FC7Enable.Checked = True) Then
+
+            FC7Label4.Enabled = True
+            FC7Use.Enabled = True
+            Fan7Mode.Enabled = True
+            Fan7MinDC.Enabled = True
+            Fan7MaxDC.Enabled = True
+            Fan7SigFreq.Enabled = True
+            Fan7Label2.Enabled = True
+            Fan7Label3.Enabled = True
+            FC7Label1.Enabled = True
+            FC7Label2.Enabled = True
+            FC7Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA7.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB7.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC7.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD7.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE7.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF7.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG7.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH7.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI7.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ7.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK7.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL7.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(6).Visible = True
+            frmPlot.FanRPM.Channel(6).Visible = True
+            frmPlot.FanPWM.Channel(6).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(6).VisibleInLegend = True
+
+        ElseIf (FC7Enable.Checked = False) Then
+            FC7Label1.Enabled = False
+            FC7Label2.Enabled = False
+            FC7Label3.Enabled = False
+            FC7Label4.Enabled = False
+            FC7Use.Enabled = False
+            Fan7Mode.Enabled = False
+            Fan7OnDC.Enabled = False
+            Fan7MinDC.Enabled = False
+            Fan7MaxDC.Enabled = False
+            Fan7SigFreq.Enabled = False
+            Fan7Label2.Enabled = False
+            FanWeight7.Enabled = False
+            Fan7Label3.Enabled = False
+            GridBoxA7.Enabled = False
+            GridBoxB7.Enabled = False
+            GridBoxC7.Enabled = False
+            GridBoxD7.Enabled = False
+            GridBoxE7.Enabled = False
+            GridBoxF7.Enabled = False
+            GridBoxG7.Enabled = False
+            GridBoxH7.Enabled = False
+            GridBoxI7.Enabled = False
+            GridBoxJ7.Enabled = False
+            GridBoxK7.Enabled = False
+            GridBoxL7.Enabled = False
+            frmPlot.FanPWM.Channel(6).Visible = False
+            frmPlot.FanRPM.Channel(6).Visible = False
+            frmPlot.FanPWM.Channel(6).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(6).VisibleInLegend = False
+
+        End If
+        If (FC7Enable.Checked = True And Fan7Mode.SelectedItem = "Off") Then
+            Fan7OnDC.Enabled = True
+        End If
+        If (FC7Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight7.Enabled = True
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Same rules as fan 2, using column 8 of the grid boxes and chart channel 7.
+    ''' </summary>
+    Private Sub FC8Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FC8Enable.CheckedChanged
+        If (FC8Enable.Checked = True) Then
+
+            FC8Label4.Enabled = True
+            FC8Use.Enabled = True
+            Fan8Mode.Enabled = True
+            Fan8MinDC.Enabled = True
+            Fan8MaxDC.Enabled = True
+            Fan8SigFreq.Enabled = True
+            Fan8Label2.Enabled = True
+            Fan8Label3.Enabled = True
+            FC8Label1.Enabled = True
+            FC8Label2.Enabled = True
+            FC8Label3.Enabled = True
+            If (Sensor1Enable.Checked = True) Then
+                GridBoxA8.Enabled = True
+            End If
+            If (Sensor2Enable.Checked = True) Then
+                GridBoxB8.Enabled = True
+            End If
+            If (Sensor3Enable.Checked = True) Then
+                GridBoxC8.Enabled = True
+            End If
+            If (Sensor4Enable.Checked = True) Then
+                GridBoxD8.Enabled = True
+            End If
+            If (Sensor5Enable.Checked = True) Then
+                GridBoxE8.Enabled = True
+            End If
+            If (Sensor6Enable.Checked = True) Then
+                GridBoxF8.Enabled = True
+            End If
+            If (Sensor7Enable.Checked = True) Then
+                GridBoxG8.Enabled = True
+            End If
+            If (Sensor8Enable.Checked = True) Then
+                GridBoxH8.Enabled = True
+            End If
+            If (Sensor9Enable.Checked = True) Then
+                GridBoxI8.Enabled = True
+            End If
+            If (Sensor10Enable.Checked = True) Then
+                GridBoxJ8.Enabled = True
+            End If
+            If (Sensor11Enable.Checked = True) Then
+                GridBoxK8.Enabled = True
+            End If
+            If (Sensor12Enable.Checked = True) Then
+                GridBoxL8.Enabled = True
+            End If
+            frmPlot.FanPWM.Channel(7).Visible = True
+            frmPlot.FanRPM.Channel(7).Visible = True
+            frmPlot.FanPWM.Channel(7).VisibleInLegend = True
+            frmPlot.FanRPM.Channel(7).VisibleInLegend = True
+
+        ElseIf (FC8Enable.Checked = False) Then
+            FC8Label1.Enabled = False
+            FC8Label2.Enabled = False
+            FC8Label3.Enabled = False
+            FC8Label4.Enabled = False
+            FC8Use.Enabled = False
+            Fan8Mode.Enabled = False
+            Fan8OnDC.Enabled = False
+            Fan8MinDC.Enabled = False
+            Fan8MaxDC.Enabled = False
+            Fan8SigFreq.Enabled = False
+            Fan8Label2.Enabled = False
+            FanWeight8.Enabled = False
+            Fan8Label3.Enabled = False
+            GridBoxA8.Enabled = False
+            GridBoxB8.Enabled = False
+            GridBoxC8.Enabled = False
+            GridBoxD8.Enabled = False
+            GridBoxE8.Enabled = False
+            GridBoxF8.Enabled = False
+            GridBoxG8.Enabled = False
+            GridBoxH8.Enabled = False
+            GridBoxI8.Enabled = False
+            GridBoxJ8.Enabled = False
+            GridBoxK8.Enabled = False
+            GridBoxL8.Enabled = False
+            frmPlot.FanPWM.Channel(7).Visible = False
+            frmPlot.FanRPM.Channel(7).Visible = False
+            frmPlot.FanPWM.Channel(7).VisibleInLegend = False
+            frmPlot.FanRPM.Channel(7).VisibleInLegend = False
+
+        End If
+        If (FC8Enable.Checked = True And Fan8Mode.SelectedItem = "Off") Then
+            Fan8OnDC.Enabled = True
+        End If
+        If (FC8Enable.Checked = True And WeightingUnits.SelectedItem <> "No Acoustic Data") Then
+            FanWeight8.Enabled = True
+        End If
+    End Sub
+
 #End Region
 
 End Class

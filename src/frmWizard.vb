@@ -687,14 +687,14 @@ Partial Public Class frmWizard
     Private Declare Function NeedWrite Lib "QstTune.dll" () As Boolean
     ''' <summary>
     ''' A Declare with no Ansi, Unicode or Auto keyword marshals String as ANSI in the current code
-    ''' page, and ByRef lets the DLL hand back a replaced string. Path characters outside that code
-    ''' page do not survive the round trip.
+    ''' page, passed ByVal as a char* (Mono cannot marshal a ByRef String here). Path characters
+    ''' outside that code page do not survive the round trip.
     ''' </summary>
-    Private Declare Function ReadConfig Lib "QstTune.dll" (ByRef INIFile As String) As Boolean
+    Private Declare Function ReadConfig Lib "QstTune.dll" (ByVal INIFile As String) As Boolean
     ''' <summary>
-    ''' Same ANSI, ByRef string marshalling as ReadConfig.
+    ''' Same ANSI, ByVal string marshalling as ReadConfig.
     ''' </summary>
-    Private Declare Function WriteConfig Lib "QstTune.dll" (ByRef INIFile As String) As Boolean
+    Private Declare Function WriteConfig Lib "QstTune.dll" (ByVal INIFile As String) As Boolean
     Private Declare Function StopMaxPower Lib "QstTune.dll" () As Boolean
     ''' <summary>
     ''' Limits are Singles both ways, here and in SetTempLimit.
@@ -713,10 +713,10 @@ Partial Public Class frmWizard
     ''' </summary>
     Private Declare Function SetPWMWeighting Lib "QstTune.dll" (ByVal Index As Integer, ByVal Temp As Integer, ByVal Weight As Single) As Boolean
     ''' <summary>
-    ''' The log path uses the same ANSI, ByRef string marshalling as ReadConfig. Append goes by
+    ''' The log path uses the same ANSI, ByVal string marshalling as ReadConfig. Append goes by
     ''' value as a 4-byte Win32 BOOL and Rate as a 32-bit integer.
     ''' </summary>
-    Private Declare Function BeginLogging Lib "QstTune.dll" (ByRef LogFile As String, ByVal Append As Boolean, ByVal Rate As Integer) As Boolean
+    Private Declare Function BeginLogging Lib "QstTune.dll" (ByVal LogFile As String, ByVal Append As Boolean, ByVal Rate As Integer) As Boolean
     ''' <summary>
     ''' BeginLogging, EndLogging and IsLogging form one set.
     ''' </summary>
@@ -775,13 +775,13 @@ Partial Public Class frmWizard
     Private Declare Function PutDtsConfig Lib "QstTune.dll" () As Boolean
     Private Declare Function NeedDtsUpdate Lib "QstTune.dll" () As Boolean
     ''' <summary>
-    ''' Same ANSI, ByRef string marshalling as ReadConfig.
+    ''' Same ANSI, ByVal string marshalling as ReadConfig.
     ''' </summary>
-    Private Declare Function ReadDtsConfig Lib "QstTune.dll" (ByRef INIFile As String) As Boolean
+    Private Declare Function ReadDtsConfig Lib "QstTune.dll" (ByVal INIFile As String) As Boolean
     ''' <summary>
-    ''' Same ANSI, ByRef string marshalling as ReadConfig.
+    ''' Same ANSI, ByVal string marshalling as ReadConfig.
     ''' </summary>
-    Private Declare Function WriteDtsConfig Lib "QstTune.dll" (ByRef INIFile As String) As Boolean
+    Private Declare Function WriteDtsConfig Lib "QstTune.dll" (ByVal INIFile As String) As Boolean
     Private Declare Function NeedDtsWrite Lib "QstTune.dll" () As Boolean
     Private Declare Function DisableDts Lib "QstTune.dll" () As Boolean
     Private Declare Function DtsSupported Lib "QstTune.dll" () As Boolean
