@@ -556,15 +556,15 @@ Partial Public Class frmWizard
         Me.Label93 = New Label With {.Bounds = New Rectangle(113, 85, 20, 18), .Text = "3"}
         Me.Label94 = New Label With {.Bounds = New Rectangle(148, 85, 20, 18), .Text = "4"}
         Me.PLabel = New Label With {.Bounds = New Rectangle(280, 62, 200, 18), .Text = "Proportional gain (Kp)", .ForeColor = Color.Gray}
-        Me.Proportional = New TrackBar With {.Bounds = New Rectangle(280, 80, 300, 45), .Minimum = KPMIN * PSCALE, .Maximum = KPMAX * PSCALE, .TickFrequency = (KPMAX * PSCALE - KPMIN * PSCALE) \ 10, .Enabled = False}
+        Me.Proportional = New TrackBar With {.Bounds = New Rectangle(280, 80, 300, 45), .Minimum = KPMIN * PSCALE, .Maximum = KPMAX * PSCALE, .Value = KPMIN * PSCALE, .TickFrequency = (KPMAX * PSCALE - KPMIN * PSCALE) \ 10, .Enabled = False}
         Me.PLabelLow = New Label With {.Bounds = New Rectangle(285, 124, 60, 18), .Text = "0.25", .ForeColor = Color.Gray}
         Me.PLabelHigh = New Label With {.Bounds = New Rectangle(525, 124, 60, 18), .Text = "3.00", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.ILabel = New Label With {.Bounds = New Rectangle(280, 147, 200, 18), .Text = "Integral gain (Ki)", .ForeColor = Color.Gray}
-        Me.Integral = New TrackBar With {.Bounds = New Rectangle(280, 165, 300, 45), .Minimum = KIMIN * ISCALE, .Maximum = KIMAX * ISCALE, .TickFrequency = (KIMAX * ISCALE - KIMIN * ISCALE) \ 10, .Enabled = False}
+        Me.Integral = New TrackBar With {.Bounds = New Rectangle(280, 165, 300, 45), .Minimum = KIMIN * ISCALE, .Maximum = KIMAX * ISCALE, .Value = KIMIN * ISCALE, .TickFrequency = (KIMAX * ISCALE - KIMIN * ISCALE) \ 10, .Enabled = False}
         Me.ILabelLow = New Label With {.Bounds = New Rectangle(285, 209, 60, 18), .Text = "1.5", .ForeColor = Color.Gray}
         Me.ILabelHigh = New Label With {.Bounds = New Rectangle(525, 209, 60, 18), .Text = "15", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.DLabel = New Label With {.Bounds = New Rectangle(280, 232, 200, 18), .Text = "Derivative gain (Kd)", .ForeColor = Color.Gray}
-        Me.Derivative = New TrackBar With {.Bounds = New Rectangle(280, 250, 300, 45), .Minimum = KDMIN * DSCALE, .Maximum = KDMAX * DSCALE, .TickFrequency = (KDMAX * DSCALE - KDMIN * DSCALE) \ 10, .Enabled = False}
+        Me.Derivative = New TrackBar With {.Bounds = New Rectangle(280, 250, 300, 45), .Minimum = KDMIN * DSCALE, .Maximum = KDMAX * DSCALE, .Value = KDMIN * DSCALE, .TickFrequency = (KDMAX * DSCALE - KDMIN * DSCALE) \ 10, .Enabled = False}
         Me.DLabelLow = New Label With {.Bounds = New Rectangle(285, 294, 60, 18), .Text = "50", .ForeColor = Color.Gray}
         Me.DLabelHigh = New Label With {.Bounds = New Rectangle(525, 294, 60, 18), .Text = "1200", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.AdvancedTuning = New CheckBox With {.Bounds = New Rectangle(280, 318, 200, 20), .Text = "Advanced tuning"}
@@ -681,15 +681,15 @@ Partial Public Class frmWizard
         Me.Label37 = New Label With {.Bounds = New Rectangle(108, 85, 20, 18), .Text = "3"}
         Me.Label38 = New Label With {.Bounds = New Rectangle(143, 85, 20, 18), .Text = "4"}
         Me.PrpmLabel = New Label With {.Bounds = New Rectangle(280, 62, 200, 18), .Text = "Proportional gain (Kp)", .ForeColor = Color.Gray}
-        Me.ProportionalRPM = New TrackBar With {.Bounds = New Rectangle(280, 80, 300, 45), .Minimum = KPMIN * PSCALE, .Maximum = KPMAX * PSCALE, .TickFrequency = (KPMAX * PSCALE - KPMIN * PSCALE) \ 10, .Enabled = False}
+        Me.ProportionalRPM = New TrackBar With {.Bounds = New Rectangle(280, 80, 300, 45), .Minimum = KPMIN * PSCALE, .Maximum = KPMAX * PSCALE, .Value = KPMIN * PSCALE, .TickFrequency = (KPMAX * PSCALE - KPMIN * PSCALE) \ 10, .Enabled = False}
         Me.PrpmLabelLow = New Label With {.Bounds = New Rectangle(285, 124, 60, 18), .Text = "0.25", .ForeColor = Color.Gray}
         Me.PrpmLabelHigh = New Label With {.Bounds = New Rectangle(525, 124, 60, 18), .Text = "3.00", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.IrpmLabel = New Label With {.Bounds = New Rectangle(280, 147, 200, 18), .Text = "Integral gain (Ki)", .ForeColor = Color.Gray}
-        Me.IntegralRPM = New TrackBar With {.Bounds = New Rectangle(280, 165, 300, 45), .Minimum = KIMIN * ISCALE, .Maximum = KIMAX * ISCALE, .TickFrequency = (KIMAX * ISCALE - KIMIN * ISCALE) \ 10, .Enabled = False}
+        Me.IntegralRPM = New TrackBar With {.Bounds = New Rectangle(280, 165, 300, 45), .Minimum = KIMIN * ISCALE, .Maximum = KIMAX * ISCALE, .Value = KIMIN * ISCALE, .TickFrequency = (KIMAX * ISCALE - KIMIN * ISCALE) \ 10, .Enabled = False}
         Me.IrpmLabelLow = New Label With {.Bounds = New Rectangle(285, 209, 60, 18), .Text = "1.5", .ForeColor = Color.Gray}
         Me.IrpmLabelHigh = New Label With {.Bounds = New Rectangle(525, 209, 60, 18), .Text = "15", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.DrpmLabel = New Label With {.Bounds = New Rectangle(280, 232, 200, 18), .Text = "Derivative gain (Kd)", .ForeColor = Color.Gray}
-        Me.DerivativeRPM = New TrackBar With {.Bounds = New Rectangle(280, 250, 300, 45), .Minimum = KDMIN * DSCALE, .Maximum = KDMAX * DSCALE, .TickFrequency = (KDMAX * DSCALE - KDMIN * DSCALE) \ 10, .Enabled = False}
+        Me.DerivativeRPM = New TrackBar With {.Bounds = New Rectangle(280, 250, 300, 45), .Minimum = KDMIN * DSCALE, .Maximum = KDMAX * DSCALE, .Value = KDMIN * DSCALE, .TickFrequency = (KDMAX * DSCALE - KDMIN * DSCALE) \ 10, .Enabled = False}
         Me.DrpmLabelLow = New Label With {.Bounds = New Rectangle(285, 294, 60, 18), .Text = "50", .ForeColor = Color.Gray}
         Me.DrpmLabelHigh = New Label With {.Bounds = New Rectangle(525, 294, 60, 18), .Text = "1200", .ForeColor = Color.Gray, .TextAlign = ContentAlignment.TopRight}
         Me.DTSAdvancedTuning = New CheckBox With {.Bounds = New Rectangle(280, 318, 200, 20), .Text = "Advanced tuning"}

@@ -451,6 +451,8 @@ Partial Public Class frmWizard
       ' Fired must be set before MsgBox, because the modal box steals focus and re-enters this
       ' handler.
       Fired = True
+      ' Kept before the refocus below, whose GotFocus overwrites OldText with the refused text.
+      Dim Previous As String = OldText
 
       MsgBox("Weighting is invalid." & vbCr & vbCr & "Expecting value between 0 and " & WeightLimit & ".", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
@@ -460,36 +462,36 @@ Partial Public Class frmWizard
         ' type straight over it.
         Case 1
           FanWeight1.Focus()
-          FanWeight1.Text = OldText
-          FanWeight1.Select(0, OldText.Length)
+          FanWeight1.Text = Previous
+          FanWeight1.Select(0, Previous.Length)
         Case 2
           FanWeight2.Focus()
-          FanWeight2.Text = OldText
-          FanWeight2.Select(0, OldText.Length)
+          FanWeight2.Text = Previous
+          FanWeight2.Select(0, Previous.Length)
         Case 3
           FanWeight3.Focus()
-          FanWeight3.Text = OldText
-          FanWeight3.Select(0, OldText.Length)
+          FanWeight3.Text = Previous
+          FanWeight3.Select(0, Previous.Length)
         Case 4
           FanWeight4.Focus()
-          FanWeight4.Text = OldText
-          FanWeight4.Select(0, OldText.Length)
+          FanWeight4.Text = Previous
+          FanWeight4.Select(0, Previous.Length)
         Case 5
           FanWeight5.Focus()
-          FanWeight5.Text = OldText
-          FanWeight5.Select(0, OldText.Length)
+          FanWeight5.Text = Previous
+          FanWeight5.Select(0, Previous.Length)
         Case 6
           FanWeight6.Focus()
-          FanWeight6.Text = OldText
-          FanWeight6.Select(0, OldText.Length)
+          FanWeight6.Text = Previous
+          FanWeight6.Select(0, Previous.Length)
         Case 7
           FanWeight7.Focus()
-          FanWeight7.Text = OldText
-          FanWeight7.Select(0, OldText.Length)
+          FanWeight7.Text = Previous
+          FanWeight7.Select(0, Previous.Length)
         Case 8
           FanWeight8.Focus()
-          FanWeight8.Text = OldText
-          FanWeight8.Select(0, OldText.Length)
+          FanWeight8.Text = Previous
+          FanWeight8.Select(0, Previous.Length)
 
       End Select
     End If

@@ -236,6 +236,20 @@ DTSGain44.CheckedChanged
     End Sub
 
     ''' <summary>
+    ''' A typed temperature gain moves the sliders, whose handler writes it. A value out of range
+    ''' is refused: the boxes are put back from the sliders before the message, so the LostFocus
+    ''' the message raises finds them valid.
+    ''' </summary>
+    Private Sub Gain_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PValue.LostFocus, IValue.LostFocus, DValue.LostFocus
+        If CheckBoxData(PValue.Text, KPMIN, KPMAX) And CheckBoxData(IValue.Text, KIMIN, KIMAX) And CheckBoxData(DValue.Text, KDMIN, KDMAX) Then
+            Call AnimateSliders(CDbl(PValue.Text) * PSCALE, CDbl(IValue.Text) * ISCALE, CDbl(DValue.Text) * DSCALE)
+        Else
+            Gain_SliderChanged(sender, e)
+            MsgBox("New PID parameter value is invalid.")
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Greys out the CPU temperature sliders, the typed boxes and all labels when advanced tuning
     ''' is off.
     ''' </summary>

@@ -1,0 +1,11 @@
+#!/usr/bin/env bash
+# Builds everything (stand-ins, program, tests) and runs the tests under Mono inside xvfb-run.
+set -euo pipefail
+cd "$(dirname "$0")"
+./build.sh tests
+export XUNIT_CONSOLE="$HOME/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+export MONO_IOMAP=all LD_LIBRARY_PATH="$PWD/build${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
+# A fresh controller state for the run; the model runs ten times faster, as the tests sample faster.
+export QSTTUNE_STATE="$(mktemp)" QSTTUNE_SPEED=10
+rm -f "$QSTTUNE_STATE"
+xvfb-run -a -s "-screen 0 1024x768x24" mono "$XUNIT_CONSOLE" build/tests/QstWizard.Tests.dll -notrait Run=Child -noshadow -parallel none "$@"
