@@ -144,7 +144,7 @@ Partial Public Class frmWizard
         Me.Label55 = New Label With {.Bounds = New Rectangle(10, 8, 700, 26), .Text = "Welcome to the fan and thermal tuning wizard", .Font = New Font(Font.FontFamily, 13, FontStyle.Bold)}
         Me.Line2A = New Label With {.Bounds = New Rectangle(10, 40, 740, 2), .BorderStyle = BorderStyle.Fixed3D}
         Me.Label113 = New Label With {.Bounds = New Rectangle(10, 55, 300, 18), .Text = "About this wizard:"}
-        Me.TextBox1 = New TextBox With {.Bounds = New Rectangle(10, 75, 680, 150), .Multiline = True, .ReadOnly = True, .Text = "This wizard tunes the fan and thermal controller of this system." & vbCrLf & vbCrLf & "It reads the controller's temperature sensors, fans and fan controllers, lets you set their usages, limits and duty cycles, runs thermal tests that compute how strongly each fan controller responds to each sensor, tests the control gains while a second window plots the live readings, and saves the result to the controller and to .ini files." & vbCrLf & vbCrLf & "Press Next to begin."}
+        Me.TextBox1 = New TextBox With {.Bounds = New Rectangle(10, 75, 680, 150), .Multiline = True, .ReadOnly = True, .TabStop = False, .Text = "This wizard tunes the fan and thermal controller of this system." & vbCrLf & vbCrLf & "It reads the controller's temperature sensors, fans and fan controllers, lets you set their usages, limits and duty cycles, runs thermal tests that compute how strongly each fan controller responds to each sensor, tests the control gains while a second window plots the live readings, and saves the result to the controller and to .ini files." & vbCrLf & vbCrLf & "Press Next to begin."}
         Me.PictureBox1 = New PictureBox With {.Bounds = New Rectangle(690, 8, 60, 40)}
         Me.Label69 = New Label With {.Bounds = New Rectangle(10, 8, 700, 26), .Text = "Start-up options", .Font = New Font(Font.FontFamily, 13, FontStyle.Bold)}
         Me.Label73 = New Label With {.Bounds = New Rectangle(10, 45, 680, 32), .Text = "The thermal tests load the system fully for up to 20 minutes. The screen saver is switched off while the wizard runs and is restored when it ends."}
@@ -598,7 +598,7 @@ Partial Public Class frmWizard
         Me.Label50 = New Label With {.Bounds = New Rectangle(8, 102, 205, 18), .Text = "Slope at throttle - 1 (C/W per °C):"}
         Me.DTSSlopeNeg1 = New TextBox With {.Bounds = New Rectangle(215, 100, 70, 20)}
         Me.Label65 = New Label With {.Bounds = New Rectangle(290, 102, 70, 18), .Text = "0 to 0.1"}
-        Me.Label51 = New Label With {.Bounds = New Rectangle(8, 128, 205, 18), .Text = "Maximum ambient temperature (°C):"}
+        Me.Label51 = New Label With {.Bounds = New Rectangle(8, 128, 205, 18), .Text = "Max ambient temperature (°C):"}
         Me.DTSMaxAmbTemp = New TextBox With {.Bounds = New Rectangle(215, 126, 70, 20)}
         Me.Label66 = New Label With {.Bounds = New Rectangle(290, 128, 70, 18), .Text = "20 to 50"}
         Me.Label70 = New Label With {.Bounds = New Rectangle(8, 156, 200, 18), .Text = "Associated with:"}

@@ -130,7 +130,9 @@ Public Class JobTests
     <Fact>
     Public Sub Job06_AcousticUnitsValuesAndAmbient()
         OnUi(Sub()
-                 Dim W As frmWizard = OpenAt(6)
+                 Dim W As frmWizard = OpenAt(3)
+                 Enter(W.Sensor5TempLimit, "70", W.Sensor6TempLimit)
+                 W.NextButton.PerformClick() : W.NextButton.PerformClick() : W.NextButton.PerformClick()
                  W.WeightingUnits.SelectedItem = "Relative Loudness (%)"
                  Assert.True(Global.QstWizard.My.MyProject.Forms.RLPopup.Visible)
                  Global.QstWizard.My.MyProject.Forms.RLPopup.Close()
@@ -146,6 +148,9 @@ Public Class JobTests
                  Enter(W.TAmbient, "61", W.FanWeight2)
                  Assert.Contains("between 10 and 60", Messages(1))
                  Assert.Equal("25", W.TAmbient.Text)
+                 ' An accepted ambient stays in its box; no sensor limit takes it.
+                 Enter(W.TAmbient, "30", W.FanWeight2)
+                 Assert.Equal({70.0F, 45.0F}, {GetTempLimit(4), GetTempLimit(5)})
                  Leave(W)
              End Sub)
     End Sub
