@@ -47,12 +47,26 @@ Public Module Harness
         Next
     End Sub
 
+    ''' <summary>The file name the next file dialog is answered with.</summary>
+    Public FileAnswer As String
+
     Private Sub Watcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watcher.Tick
         For Each Open As Form In Application.OpenForms
             If Open.GetType().Name = "MessageBoxForm" AndAlso Open.Visible Then
                 Dim Text As FieldInfo = Open.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Messages.Add(CStr(Text.GetValue(Open)))
                 Open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.Retry)
+                Exit For
+            ElseIf FileAnswer IsNot Nothing AndAlso Open.Visible AndAlso (Open.Text = "Save As" Or Open.Text = "Open") Then
+                ' Mono's file dialog: its editable combo holds the file name, its Save/Open button accepts.
+                Dim Controls As New List(Of Control)({Open})
+                For Index As Integer = 0 To Int32.MaxValue
+                    If Index >= Controls.Count Then Exit For
+                    Controls.AddRange(Controls(Index).Controls.Cast(Of Control)())
+                Next
+                Controls.OfType(Of ComboBox)().First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = FileAnswer
+                FileAnswer = Nothing
+                Controls.OfType(Of Button)().First(Function(Accept) Accept.Text = "Save" Or Accept.Text = "Open").PerformClick()
                 Exit For
             End If
         Next

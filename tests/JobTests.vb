@@ -60,6 +60,12 @@ Public Class JobTests
                  Assert.Equal("77", W.Sensor4TempLimit.Text)
                  Assert.Equal(0.7F, GetDtsTcOffset(), 3)
                  Assert.Equal("0", ScreenSaverSetting())
+                 W.BackButton.PerformClick()
+                 W.LogYN.Checked = True
+                 FileAnswer = Path.Combine(Path.GetTempPath(), "run.csv")
+                 W.LogBrowseButton.PerformClick()
+                 Assert.Equal(Path.Combine(Path.GetTempPath(), "run.csv"), W.LogFile.Text)
+                 Assert.Equal(Path.Combine(Path.GetTempPath(), "runDTS.csv"), W.DTSLogFile.Text)
                  Leave(W)
              End Sub)
     End Sub
