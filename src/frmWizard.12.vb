@@ -917,7 +917,7 @@ Partial Public Class frmWizard
     Private Sub NextButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles NextButton.Click
         ' Leaving the start-up page applies its choices; a file that cannot be read keeps the user there.
         If CurrentPage = 2 Then
-            If INIfileYN.Checked And Not ReadConfig(INIFile.Text) Then
+            If INIfileYN.Checked AndAlso Not ReadConfig(INIFile.Text) Then
                 MsgBox("Unable to read the settings from " & INIFile.Text & ".", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
                 Exit Sub
             End If
