@@ -1459,6 +1459,14 @@ Partial Public Class frmWizard
 
     End Sub
 
+    Private Sub DTSParams_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DTSIntTc.KeyPress, DTSIntNeg1.KeyPress, DTSSlopeTc.KeyPress, DTSSlopeNeg1.KeyPress, DTSMaxAmbTemp.KeyPress, _
+            TempCorrSlope.KeyPress, TempCorrOffset.KeyPress, DTSPsi1.KeyPress, DTSPsi2.KeyPress, DTSPsi3.KeyPress, DTSPsi4.KeyPress, DTSPsi5.KeyPress, DTSPsi6.KeyPress, _
+            DTSRPM1.KeyPress, DTSRPM2.KeyPress, DTSRPM3.KeyPress, DTSRPM4.KeyPress, DTSRPM5.KeyPress, DTSRPM6.KeyPress
+        ' Any keystroke clears Fired, so a value typed after a rejection is always validated on
+        ' the next LostFocus.
+        Fired = False
+    End Sub
+
     ''' <summary>
     ''' Refreshes the live fan and temperature readings with the same rules as the selection
     ''' handler, including the fixed 40 for "NO Sensor".

@@ -242,7 +242,11 @@ DTSGain44.CheckedChanged
     ''' </summary>
     Private Sub Gain_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PValue.LostFocus, IValue.LostFocus, DValue.LostFocus
         If CheckBoxData(PValue.Text, KPMIN, KPMAX) And CheckBoxData(IValue.Text, KIMIN, KIMAX) And CheckBoxData(DValue.Text, KDMIN, KDMAX) Then
-            Call AnimateSliders(CDbl(PValue.Text) * PSCALE, CDbl(IValue.Text) * ISCALE, CDbl(DValue.Text) * DSCALE)
+            ' The three values are read before any slider moves, as each move rewrites all three boxes.
+            Dim P As Integer = CDbl(PValue.Text) * PSCALE, I As Integer = CDbl(IValue.Text) * ISCALE, D As Integer = CDbl(DValue.Text) * DSCALE
+            Proportional.Value = P
+            Integral.Value = I
+            Derivative.Value = D
         Else
             Gain_SliderChanged(sender, e)
             MsgBox("New PID parameter value is invalid.")

@@ -119,6 +119,17 @@ Public Module Walk
         Pause(30)
     End Sub
 
+    ''' <summary>Types over a box's text key by key, as a user does, then focus goes to another control.</summary>
+    Public Sub Press(ByVal Box As TextBox, ByVal Text As String, ByVal Away As Control)
+        Box.SelectAll()
+        For Each Key As Char In Text
+            GetType(TextBox).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Box, _
+                {Message.Create(Box.Handle, &H102, New IntPtr(AscW(Key)), IntPtr.Zero)})
+        Next
+        Away.Focus()
+        Pause(30)
+    End Sub
+
     ''' <summary>The plot window, the default instance the wizard draws in.</summary>
     Public Function Plot() As frmPlot
         Return Global.QstWizard.My.MyProject.Forms.frmPlot
@@ -154,6 +165,7 @@ Public Module Device
     Public Declare Function GetDtsTmOffset Lib "QstTune.dll" () As Single
     Public Declare Function GetDtsPtPsi Lib "QstTune.dll" (ByVal Index As Integer) As Single
     Public Declare Function GetDtsPtRpm Lib "QstTune.dll" (ByVal Index As Integer) As Integer
+    Public Declare Function GetDtsMaxAmbTemp Lib "QstTune.dll" () As Single
     Public Declare Function GetDtsAssocFan Lib "QstTune.dll" () As Integer
     Public Declare Function GetTempCorrSlope Lib "QstTune.dll" (ByVal Index As Integer) As Single
     Public Declare Function GetTempCorrOffset Lib "QstTune.dll" (ByVal Index As Integer) As Single

@@ -244,10 +244,13 @@ Public Class JobTests
                  Enter(W.DTSSlopeTc, "0.05", W.DTSIntTc)
                  Assert.Equal(0.05F, GetDtsTcSlope())
                  Assert.Equal(0.5F, GetDtsTcOffset())
-                 Dim Slope As String = W.TempCorrSlope.Text
-                 Enter(W.TempCorrSlope, "11", W.DTSPsi3)
+                 Dim MaxAmb As String = W.DTSMaxAmbTemp.Text
+                 Enter(W.DTSMaxAmbTemp, "60", W.DTSAssocTempMonitor)
                  Assert.Contains("New DTS parameter value is invalid", Messages(0))
-                 Assert.Equal(Slope, W.TempCorrSlope.Text)
+                 Assert.Equal(MaxAmb, W.DTSMaxAmbTemp.Text)
+                 ' A value typed into the same box after the refusal is checked and written.
+                 Press(W.DTSMaxAmbTemp, "45", W.DTSAssocTempMonitor)
+                 Assert.Equal(45.0F, GetDtsMaxAmbTemp())
                  Enter(W.DTSPsi3, "0.35", W.DTSRPM3)
                  Assert.Equal(0.35F, GetDtsPtPsi(2))
                  Enter(W.DTSRPM3, "1900", W.DTSPsi3)
