@@ -756,17 +756,18 @@ Partial Public Class frmWizard
         If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             LogFile.Text = SaveFileDialog1.FileName
         End If
-        ' The second log name is formed by inserting "DTS" before the first dot: "run.csv" gives
-        ' "runDTS.csv" and "run" gives "runDTS". Only the first two pieces are used, so "a.b.c"
-        ' gives "aDTS.b". This runs even when the dialog is cancelled, using whatever LogFile
-        ' holds.
-        Temp2 = Split(LogFile.Text, ".")
+        ' The second log name is formed by inserting "DTS" before the first dot of the file name,
+        ' in the same folder: "run.csv" gives "runDTS.csv" and "run" gives "runDTS". Only the first
+        ' two pieces are used, so "a.b.c" gives "aDTS.b". This runs even when the dialog is
+        ' cancelled, using whatever LogFile holds.
+        Dim Folder As Integer = Math.Max(InStrRev(LogFile.Text, "\"), InStrRev(LogFile.Text, "/"))
+        Temp2 = Split(Mid(LogFile.Text, Folder + 1), ".")
 
         ' User doesn't want extension in message script file name
         If Temp2.Length = 1 Then
-            DTSLogFile.Text = Temp2(0) & "DTS"
+            DTSLogFile.Text = LogFile.Text.Substring(0, Folder) & Temp2(0) & "DTS"
         Else
-            DTSLogFile.Text = Temp2(0) & "DTS." & Temp2(1)
+            DTSLogFile.Text = LogFile.Text.Substring(0, Folder) & Temp2(0) & "DTS." & Temp2(1)
 
         End If
 

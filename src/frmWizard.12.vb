@@ -1046,33 +1046,34 @@ Partial Public Class frmWizard
 
         TextBoxValue = "0"
 
-        ' The box is reformatted before its text is read, so the value checked and written is the
-        ' rounded one, e.g. 1.23456 becomes 1.2346.
-        If CurrentDtsBox = 1 Then
+        ' A box holding a number is reformatted before its text is read, so the value checked and
+        ' written is the rounded one, e.g. 1.23456 becomes 1.2346. Other text goes to the check as
+        ' typed and is refused there.
+        If CurrentDtsBox = 1 AndAlso IsNumeric(DTSIntTc.Text) Then
             DTSIntTc.Text = FormatNumber(DTSIntTc.Text, 4)
         End If
 
-        If CurrentDtsBox = 2 Then
+        If CurrentDtsBox = 2 AndAlso IsNumeric(DTSIntNeg1.Text) Then
             DTSIntNeg1.Text = FormatNumber(DTSIntNeg1.Text, 4)
         End If
 
-        If CurrentDtsBox = 3 Then
+        If CurrentDtsBox = 3 AndAlso IsNumeric(DTSSlopeTc.Text) Then
             DTSSlopeTc.Text = FormatNumber(DTSSlopeTc.Text, 4)
         End If
 
-        If CurrentDtsBox = 4 Then
+        If CurrentDtsBox = 4 AndAlso IsNumeric(DTSSlopeNeg1.Text) Then
             DTSSlopeNeg1.Text = FormatNumber(DTSSlopeNeg1.Text, 4)
         End If
 
-        If CurrentDtsBox = 5 Then
+        If CurrentDtsBox = 5 AndAlso IsNumeric(DTSMaxAmbTemp.Text) Then
             DTSMaxAmbTemp.Text = FormatNumber(DTSMaxAmbTemp.Text, 1)
         End If
 
-        If CurrentDtsBox = 6 Then
+        If CurrentDtsBox = 6 AndAlso IsNumeric(TempCorrSlope.Text) Then
             TempCorrSlope.Text = FormatNumber(TempCorrSlope.Text, 2)
         End If
 
-        If CurrentDtsBox = 7 Then
+        If CurrentDtsBox = 7 AndAlso IsNumeric(TempCorrOffset.Text) Then
             TempCorrOffset.Text = FormatNumber(TempCorrOffset.Text, 2)
         End If
 
@@ -1236,27 +1237,27 @@ Partial Public Class frmWizard
 
         TextBoxValue = "0"
 
-        If CurrentPsiBox = 1 Then
+        If CurrentPsiBox = 1 AndAlso IsNumeric(DTSPsi1.Text) Then
             DTSPsi1.Text = FormatNumber(DTSPsi1.Text, 4)
         End If
 
-        If CurrentPsiBox = 2 Then
+        If CurrentPsiBox = 2 AndAlso IsNumeric(DTSPsi2.Text) Then
             DTSPsi2.Text = FormatNumber(DTSPsi2.Text, 4)
         End If
 
-        If CurrentPsiBox = 3 Then
+        If CurrentPsiBox = 3 AndAlso IsNumeric(DTSPsi3.Text) Then
             DTSPsi3.Text = FormatNumber(DTSPsi3.Text, 4)
         End If
 
-        If CurrentPsiBox = 4 Then
+        If CurrentPsiBox = 4 AndAlso IsNumeric(DTSPsi4.Text) Then
             DTSPsi4.Text = FormatNumber(DTSPsi4.Text, 4)
         End If
 
-        If CurrentPsiBox = 5 Then
+        If CurrentPsiBox = 5 AndAlso IsNumeric(DTSPsi5.Text) Then
             DTSPsi5.Text = FormatNumber(DTSPsi5.Text, 4)
         End If
 
-        If CurrentPsiBox = 6 Then
+        If CurrentPsiBox = 6 AndAlso IsNumeric(DTSPsi6.Text) Then
             DTSPsi6.Text = FormatNumber(DTSPsi6.Text, 4)
         End If
 
@@ -1357,27 +1358,27 @@ Partial Public Class frmWizard
 
         TextBoxValue = "0"
 
-        If CurrentRpmBox = 1 Then
+        If CurrentRpmBox = 1 AndAlso IsNumeric(DTSRPM1.Text) Then
             DTSRPM1.Text = FormatNumber(DTSRPM1.Text, 0)
         End If
 
-        If CurrentRpmBox = 2 Then
+        If CurrentRpmBox = 2 AndAlso IsNumeric(DTSRPM2.Text) Then
             DTSRPM2.Text = FormatNumber(DTSRPM2.Text, 0)
         End If
 
-        If CurrentRpmBox = 3 Then
+        If CurrentRpmBox = 3 AndAlso IsNumeric(DTSRPM3.Text) Then
             DTSRPM3.Text = FormatNumber(DTSRPM3.Text, 0)
         End If
 
-        If CurrentRpmBox = 4 Then
+        If CurrentRpmBox = 4 AndAlso IsNumeric(DTSRPM4.Text) Then
             DTSRPM4.Text = FormatNumber(DTSRPM4.Text, 0)
         End If
 
-        If CurrentRpmBox = 5 Then
+        If CurrentRpmBox = 5 AndAlso IsNumeric(DTSRPM5.Text) Then
             DTSRPM5.Text = FormatNumber(DTSRPM5.Text, 0)
         End If
 
-        If CurrentRpmBox = 6 Then
+        If CurrentRpmBox = 6 AndAlso IsNumeric(DTSRPM6.Text) Then
             DTSRPM6.Text = FormatNumber(DTSRPM6.Text, 0)
         End If
 
@@ -1461,7 +1462,8 @@ Partial Public Class frmWizard
 
     Private Sub DTSParams_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles DTSIntTc.KeyPress, DTSIntNeg1.KeyPress, DTSSlopeTc.KeyPress, DTSSlopeNeg1.KeyPress, DTSMaxAmbTemp.KeyPress, _
             TempCorrSlope.KeyPress, TempCorrOffset.KeyPress, DTSPsi1.KeyPress, DTSPsi2.KeyPress, DTSPsi3.KeyPress, DTSPsi4.KeyPress, DTSPsi5.KeyPress, DTSPsi6.KeyPress, _
-            DTSRPM1.KeyPress, DTSRPM2.KeyPress, DTSRPM3.KeyPress, DTSRPM4.KeyPress, DTSRPM5.KeyPress, DTSRPM6.KeyPress
+            DTSRPM1.KeyPress, DTSRPM2.KeyPress, DTSRPM3.KeyPress, DTSRPM4.KeyPress, DTSRPM5.KeyPress, DTSRPM6.KeyPress, _
+            PrpmValue.KeyPress, IrpmValue.KeyPress, DrpmValue.KeyPress
         ' Any keystroke clears Fired, so a value typed after a rejection is always validated on
         ' the next LostFocus.
         Fired = False

@@ -56,18 +56,16 @@ Partial Public Class frmWizard
                 "Do you want to save these settings?", _
                vbYesNo + vbSystemModal) = vbYes Then
                 SaveDts = True
-                MEUpdate.Checked = True
             End If
         ElseIf NeedDtsUpdate() And DTSYN.Checked And MEUpdate.Checked Then
             SaveDts = True
         End If
-        If MEUpdate.Checked Then
-            PutConfig()
-            If SaveDts Then PutDtsConfig()
-            ' Reset so the .INI stage decides on its own whether to write DTS settings; otherwise
-            ' a QST-only save would also write the DTS .INI.
-            SaveDts = False
-        End If
+        ' A Yes to the DTS prompt alone saves the DTS settings, not the main ones the user declined.
+        If MEUpdate.Checked Then PutConfig()
+        If SaveDts Then PutDtsConfig()
+        ' Reset so the .INI stage decides on its own whether to write DTS settings; otherwise
+        ' a QST-only save would also write the DTS .INI.
+        SaveDts = False
         If NeedWrite() And (INIUpdate.Checked = False) Then
             If MsgBox("Updated settings have not been saved to the .INI file." & vbCrLf & vbCrLf & _
                 "Do you want to save these settings?", _
@@ -82,7 +80,6 @@ Partial Public Class frmWizard
             If MsgBox("Updated DTS specification settings have not been saved to the .INI file." & vbCrLf & vbCrLf & _
                 "Do you want to save these settings?", _
                vbYesNo + vbSystemModal) = vbYes Then
-                INIUpdate.Checked = True
                 SaveDts = True
             End If
         ElseIf NeedDtsWrite() And DTSYN.Checked And (INIUpdate.Checked = True) Then
@@ -95,19 +92,18 @@ Partial Public Class frmWizard
             SaveDts = False
         End If
         ' Writes an extra copy to a user-chosen path, main settings first, then DTS settings with
-        ' one retry.
+        ' one retry. A cancelled dialog writes nothing.
         If NewINI.Checked Then
-            Call SaveFileDialog1.ShowDialog()
-            IniFilename = SaveFileDialog1.FileName
-            Call WriteConfig(IniFilename)
+            If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                IniFilename = SaveFileDialog1.FileName
+                If WriteConfig(IniFilename) = False Then MsgBox("QST new .ini file writing failed. Please make sure path ends with '.ini'.")
+            End If
             If DTSYN.Checked And DtsLoaded() Then
-                Call SaveFileDialog1.ShowDialog()
-                If WriteDtsConfig(SaveFileDialog1.FileName) = False Then
+                If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso WriteDtsConfig(SaveFileDialog1.FileName) = False Then
                     If MsgBox("QST DTS new .ini file writing failed. Please make sure path ends with '.ini'." & vbCrLf & vbCrLf & _
                         "Try again?", _
                        vbYesNo + vbSystemModal) = vbYes Then
-                        Call SaveFileDialog1.ShowDialog()
-                        If WriteDtsConfig(SaveFileDialog1.FileName) = False Then
+                        If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK AndAlso WriteDtsConfig(SaveFileDialog1.FileName) = False Then
                             MsgBox("QST DTS new .ini file writing failed again.")
                         End If
                     End If

@@ -520,7 +520,8 @@ NextX:
             Amax = -10000
             For FC = 1 To FCCount
                 ' CSng throws InvalidCastException if any acoustic box is not numeric.
-                If CSng(Acoustics(FC).Text) > Amax Then Amax = CSng(Acoustics(FC).Text)
+                AcousticWeighting(FC) = CSng(Acoustics(FC).Text)
+                If AcousticWeighting(FC) > Amax Then Amax = AcousticWeighting(FC)
             Next
             If Amax <= 0 Then
                 Amin = 0
@@ -530,11 +531,12 @@ NextX:
                 For FC = 1 To FCCount
                     AcousticWeighting(FC) = AcousticWeighting(FC) + (-Amin)
                 Next
+                Amax = Amax - Amin
             End If
             For FC = 1 To FCCount
                 ' Noise is taken relative to the loudest function. Example: readings 30 and 40
-                ' give 0.75 and 1.0.
-                AcousticWeighting(FC) = CSng(Acoustics(FC).Text) / Amax
+                ' give 0.75 and 1.0. Readings that are all zero are equally loud: 1.0 each.
+                If Amax = 0 Then AcousticWeighting(FC) = 1 Else AcousticWeighting(FC) = AcousticWeighting(FC) / Amax
             Next
         End If
 

@@ -215,6 +215,7 @@ Partial Public Class frmWizard
 
         e.Graphics.DrawString("Increased Response", Font1, Brushes.Black, -248, 210)
         e.Graphics.RotateTransform(0)
+        Font1.Dispose()
 
     End Sub
 
@@ -260,6 +261,7 @@ Partial Public Class frmWizard
         ' matching this meter's arrow moved 20 pixels left.
         e.Graphics.DrawString("Increased Response", Font1, Brushes.Black, -248, 190)
         e.Graphics.RotateTransform(0)
+        Font1.Dispose()
 
     End Sub
 

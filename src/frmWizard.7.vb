@@ -197,15 +197,15 @@ Partial Public Class frmWizard
         Dim Point As Integer
         Dim DiffSum As Single = 0
         Dim ActualRPM, TargetValue As Single
-        Dim PointCount As Integer = PointCounter - 1 - StartPoint
+        Dim PointCount As Integer = PointCounter - StartPoint
         For Point = StartPoint To PointCounter - 1
             ActualRPM = My.Forms.frmPlot.FanRPM.get_Channel(DtsAssocFan).DataY(Point)
             TargetValue = My.Forms.frmPlot.FanRPM.get_Channel(FanCount).DataY(Point)
             ' Absolute gap, so running above or below target both add to the sum.
             DiffSum += Math.Abs(ActualRPM - TargetValue)
         Next
-        ' If PointCount is 0 this is floating division, giving Infinity or NaN rather than an
-        ' exception.
+        ' PointCount is the number of points summed. With no points this is floating division,
+        ' giving NaN rather than an exception.
         AveDiff = DiffSum / Math.Abs(PointCount)
         Return AveDiff
     End Function

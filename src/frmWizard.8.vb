@@ -210,17 +210,17 @@ Partial Public Class frmWizard
       Psi(Index) = GetDtsPtPsi(Index - 1)
     Next
 
-    If TjStar < Psi(1) Then
+    If TjStar <= Psi(1) Then
       TargetRpm = Rpm(1)
-    ElseIf TjStar > Psi(1) And TjStar < Psi(2) Then
+    ElseIf TjStar > Psi(1) And TjStar <= Psi(2) Then
       TargetRpm = ((Rpm(2) - Rpm(1)) / (Psi(2) - Psi(1))) * TjStar - ((Rpm(2) - Rpm(1)) / (Psi(2) - Psi(1))) * Psi(2) + Rpm(2)
-    ElseIf TjStar > Psi(2) And TjStar < Psi(3) Then
+    ElseIf TjStar > Psi(2) And TjStar <= Psi(3) Then
       TargetRpm = ((Rpm(3) - Rpm(2)) / (Psi(3) - Psi(2))) * TjStar - ((Rpm(3) - Rpm(2)) / (Psi(3) - Psi(2))) * Psi(3) + Rpm(3)
-    ElseIf TjStar > Psi(3) And TjStar < Psi(4) Then
+    ElseIf TjStar > Psi(3) And TjStar <= Psi(4) Then
       TargetRpm = ((Rpm(4) - Rpm(3)) / (Psi(4) - Psi(3))) * TjStar - ((Rpm(4) - Rpm(3)) / (Psi(4) - Psi(3))) * Psi(4) + Rpm(4)
-    ElseIf TjStar > Psi(4) And TjStar < Psi(5) Then
+    ElseIf TjStar > Psi(4) And TjStar <= Psi(5) Then
       TargetRpm = ((Rpm(5) - Rpm(4)) / (Psi(5) - Psi(4))) * TjStar - ((Rpm(5) - Rpm(4)) / (Psi(5) - Psi(4))) * Psi(5) + Rpm(5)
-    ElseIf TjStar > Psi(5) And TjStar < Psi(6) Then
+    ElseIf TjStar > Psi(5) And TjStar <= Psi(6) Then
       TargetRpm = ((Rpm(6) - Rpm(5)) / (Psi(6) - Psi(5))) * TjStar - ((Rpm(6) - Rpm(5)) / (Psi(6) - Psi(5))) * Psi(6) + Rpm(6)
     ElseIf TjStar > Psi(6) Then
       TargetRpm = Rpm(6)

@@ -169,15 +169,14 @@ DTSGain44.CheckedChanged
             Dim num As Integer
             Dim str As String
             Dim s As String = "0"
-            If (CurrentDtsBox = 1) Then
+            If (CurrentDtsBox = 1) AndAlso IsNumeric(PrpmValue.Text) Then
                 PrpmValue.Text = FormatNumber(PrpmValue.Text, 2)
             End If
-            If (CurrentDtsBox = 2) Then
-                ' Integral is cut to one decimal before the check and the write. A preset of 3.33
-                ' becomes 3.3 once the user tabs out of this box.
-                IrpmValue.Text = FormatNumber(IrpmValue.Text, 1)
+            If (CurrentDtsBox = 2) AndAlso IsNumeric(IrpmValue.Text) Then
+                ' Integral keeps hundredths, as the presets and the slider do: 3.33 stays 3.33.
+                IrpmValue.Text = FormatNumber(IrpmValue.Text, 2)
             End If
-            If (CurrentDtsBox = 3) Then
+            If (CurrentDtsBox = 3) AndAlso IsNumeric(DrpmValue.Text) Then
                 DrpmValue.Text = FormatNumber(DrpmValue.Text, 0)
             End If
             If (CurrentDtsBox = 1) Then

@@ -47,8 +47,8 @@ Public Module Harness
         Next
     End Sub
 
-    ''' <summary>The file name the next file dialog is answered with.</summary>
-    Public FileAnswer As String
+    ''' <summary>The file names the next file dialogs are answered with; Nothing cancels the dialog.</summary>
+    Public ReadOnly FileAnswers As New Queue(Of String)
 
     Private Sub Watcher_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Watcher.Tick
         For Each Open As Form In Application.OpenForms
@@ -57,15 +57,19 @@ Public Module Harness
                 Messages.Add(CStr(Text.GetValue(Open)))
                 Open.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.Retry)
                 Exit For
-            ElseIf FileAnswer IsNot Nothing AndAlso Open.Visible AndAlso (Open.Text = "Save As" Or Open.Text = "Open") Then
+            ElseIf FileAnswers.Count > 0 AndAlso Open.Visible AndAlso (Open.Text = "Save As" Or Open.Text = "Open") Then
                 ' Mono's file dialog: its editable combo holds the file name, its Save/Open button accepts.
                 Dim Controls As New List(Of Control)({Open})
                 For Index As Integer = 0 To Int32.MaxValue
                     If Index >= Controls.Count Then Exit For
                     Controls.AddRange(Controls(Index).Controls.Cast(Of Control)())
                 Next
-                Controls.OfType(Of ComboBox)().First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = FileAnswer
-                FileAnswer = Nothing
+                Dim Name As String = FileAnswers.Dequeue()
+                If Name Is Nothing Then
+                    Controls.OfType(Of Button)().First(Function(Cancel) Cancel.Text = "Cancel").PerformClick()
+                    Exit For
+                End If
+                Controls.OfType(Of ComboBox)().First(Function(Box) Box.DropDownStyle = ComboBoxStyle.DropDown).Text = Name
                 Controls.OfType(Of Button)().First(Function(Accept) Accept.Text = "Save" Or Accept.Text = "Open").PerformClick()
                 Exit For
             End If
@@ -201,17 +205,18 @@ Public Module Device
     End Function
 
     ''' <summary>
-    ''' Runs Job12Child in its own process (KillMe ends a process with End), with its own home
-    ''' folder, registry and controller state file, and waits for it.
+    ''' Runs the child test that Variable names (Job12Child by FINISH_INI) in its own process (KillMe
+    ''' ends a process with End), with its own home folder, registry and controller state file, and
+    ''' waits for it.
     ''' </summary>
-    Public Function FinishInChild(ByVal Home As String, ByVal Ini As String) As Diagnostics.Process
+    Public Function FinishInChild(ByVal Home As String, ByVal Ini As String, Optional ByVal Variable As String = "FINISH_INI") As Diagnostics.Process
         Dim Key As String = IO.Path.Combine(Home, ".mono/registry/CurrentUser/control panel/desktop")
         IO.Directory.CreateDirectory(Key)
         IO.File.WriteAllText(IO.Path.Combine(Key, "values.xml"), "<values><value name=""ScreenSaveActive"" type=""string"">1</value></values>")
         Dim Start As New Diagnostics.ProcessStartInfo("mono", String.Format("""{0}"" ""{1}"" -trait Run=Child -noshadow", _
             Environment.GetEnvironmentVariable("XUNIT_CONSOLE"), GetType(Device).Assembly.Location)) With {.UseShellExecute = False}
         Start.EnvironmentVariables("HOME") = Home
-        Start.EnvironmentVariables("FINISH_INI") = Ini
+        Start.EnvironmentVariables(Variable) = Ini
         Start.EnvironmentVariables("QSTTUNE_STATE") = IO.Path.Combine(Home, "state")
         Dim Child As Diagnostics.Process = Diagnostics.Process.Start(Start)
         Child.WaitForExit(180000)

@@ -62,10 +62,12 @@ Public Class JobTests
                  Assert.Equal("0", ScreenSaverSetting())
                  W.BackButton.PerformClick()
                  W.LogYN.Checked = True
-                 FileAnswer = Path.Combine(Path.GetTempPath(), "run.csv")
+                 ' The DTS log goes beside the log, also when the folder's name holds a dot.
+                 Dim Folder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "user.name")).FullName
+                 FileAnswers.Enqueue(Path.Combine(Folder, "run.csv"))
                  W.LogBrowseButton.PerformClick()
-                 Assert.Equal(Path.Combine(Path.GetTempPath(), "run.csv"), W.LogFile.Text)
-                 Assert.Equal(Path.Combine(Path.GetTempPath(), "runDTS.csv"), W.DTSLogFile.Text)
+                 Assert.Equal(Path.Combine(Folder, "run.csv"), W.LogFile.Text)
+                 Assert.Equal(Path.Combine(Folder, "runDTS.csv"), W.DTSLogFile.Text)
                  Leave(W)
              End Sub)
     End Sub
@@ -260,6 +262,11 @@ Public Class JobTests
                  W.DTSFanSpeed.Text = ""
                  Pause(1300)
                  Assert.NotEqual("", W.DTSFanSpeed.Text)
+                 ' Text that is no number is refused too, and the box gets its own earlier text back.
+                 Dim Slope As String = W.TempCorrSlope.Text
+                 Enter(W.TempCorrSlope, "abc", W.TempCorrOffset)
+                 Assert.Contains("New DTS parameter value is invalid", Messages(1))
+                 Assert.Equal(Slope, W.TempCorrSlope.Text)
                  Leave(W)
              End Sub)
     End Sub
@@ -275,13 +282,15 @@ Public Class JobTests
                  Assert.Equal(700.0F, GetDtsRpmKd(0))
                  Enter(W.PrpmValue, "3.5", W.DrpmValue)
                  Assert.Contains("New DTS PID parameter value is invalid", Messages(0))
+                 Enter(W.PrpmValue, "abc", W.DrpmValue)
+                 Assert.Contains("New DTS PID parameter value is invalid", Messages(1))
                  Assert.Equal(0.67F, GetDtsRpmKp(0))
                  ' The test first asks for elevated ambient, then cannot log to a missing folder.
                  W.LogYN.Checked = True
                  W.DTSLogFile.Text = Path.Combine(Path.GetTempPath(), "missing", "dts.csv")
                  Answer(DialogResult.OK, DialogResult.Retry)
                  W.TestDTSGains.PerformClick()
-                 Assert.Contains("Unable to start data logging", Messages(2))
+                 Assert.Contains("Unable to start data logging", Messages(3))
                  Assert.Equal("Test DTS RPM Gains", W.TestDTSGains.Text)
                  Leave(W)
              End Sub)
@@ -322,6 +331,54 @@ Public Class JobTests
                      W.NextButton.PerformClick()
                  Loop
                  Assert.True(W.MEUpdate.Checked And W.INIUpdate.Checked)
+                 W.FinishButton.PerformClick()
+             End Sub)
+        Throw New Exception("Finish returned instead of ending the program.")
+    End Sub
+
+    <Fact>
+    Public Sub Job12_DeclinedMainSettingsStayUnsavedWhenOnlyTheDtsSettingsAreSaved()
+        Dim Home As String = Path.Combine(Path.GetTempPath(), "finish-" & Guid.NewGuid().ToString("N"))
+        Dim Ini As String = Path.Combine(Home, "settings.ini")
+        Directory.CreateDirectory(Home)
+        OnUi(Sub()
+                 Restore()
+                 WriteConfig(Ini)
+             End Sub)
+        Dim Child As Diagnostics.Process = FinishInChild(Home, Ini, "FINISH_DTS")
+        Assert.Equal(0, Child.ExitCode)
+        Assert.DoesNotContain("TempLimit3=88", File.ReadAllText(Path.Combine(Home, "state")))
+        Assert.Contains("DtsMaxAmbTemp=40", File.ReadAllText(Path.Combine(Home, "state")))
+        Assert.DoesNotContain("TempLimit3=88", File.ReadAllText(Ini))
+        Assert.Contains("DtsMaxAmbTemp=40", File.ReadAllText(Path.Combine(Home, "dts.ini")))
+        ' The new copy keeps the main settings when the DTS copy's dialog is cancelled.
+        Assert.Contains("TempLimit3=88", File.ReadAllText(Path.Combine(Home, "copy.ini")))
+    End Sub
+
+    ''' <summary>Run by the test above in a child process: the user declines the main settings and saves the DTS ones.</summary>
+    <Fact, Trait("Run", "Child")>
+    Public Sub Job12DtsChild()
+        Dim Ini As String = Environment.GetEnvironmentVariable("FINISH_DTS")
+        If Ini Is Nothing Then Return
+        OnUi(Sub()
+                 Dim W As frmWizard = OpenAt(2, True)
+                 W.INIfileYN.Checked = True
+                 W.INIFile.Text = Ini
+                 W.DTSPath.Text = Path.Combine(Path.GetDirectoryName(Ini), "dts.ini")
+                 W.NextButton.PerformClick()
+                 Enter(W.Sensor4TempLimit, "88", W.Sensor5TempLimit)
+                 Do While Page(W) < 10
+                     W.NextButton.PerformClick()
+                 Loop
+                 Enter(W.DTSMaxAmbTemp, "40", W.DTSAssocTempMonitor)
+                 W.NextButton.PerformClick()
+                 W.NextButton.PerformClick()
+                 W.MEUpdate.Checked = False
+                 W.INIUpdate.Checked = False
+                 W.NewINI.Checked = True
+                 Answer(DialogResult.No, DialogResult.Yes, DialogResult.No, DialogResult.Yes)
+                 FileAnswers.Enqueue(Path.Combine(Path.GetDirectoryName(Ini), "copy.ini"))
+                 FileAnswers.Enqueue(Nothing)
                  W.FinishButton.PerformClick()
              End Sub)
         Throw New Exception("Finish returned instead of ending the program.")

@@ -84,6 +84,12 @@ Public Class RuleTests
                  W.FanWeight3.Text = "30"
                  Invoke(W, "ApplyAcoustics", Ratio)
                  Near({1.0F, 1.0F, 0.0F}, {Ratio(1, 2), Ratio(2, 2), Ratio(3, 2)})
+                 ' Acoustic values all left at zero are equally loud and change no ratio.
+                 W.FanWeight1.Text = "0"
+                 W.FanWeight2.Text = "0"
+                 W.FanWeight3.Text = "0"
+                 Invoke(W, "ApplyAcoustics", Ratio)
+                 Near({1.0F, 1.0F, 0.0F}, {Ratio(1, 2), Ratio(2, 2), Ratio(3, 2)})
                  Leave(W)
              End Sub)
     End Sub
@@ -126,6 +132,8 @@ Public Class RuleTests
                  Assert.Equal(1000.0F, CSng(Invoke(W, "TargetRpm", 70.0F, 35.0F, 80.0F, 100.0F)))
                  Assert.Equal(2000.0F, CSng(Invoke(W, "TargetRpm", 90.0F, 35.0F, 80.0F, 100.0F)), 1)
                  Assert.Equal(3000.0F, CSng(Invoke(W, "TargetRpm", 110.0F, 35.0F, 80.0F, 100.0F)))
+                 ' At T1 the scaled temperature is exactly the last point's 0.5.
+                 Assert.Equal(3000.0F, CSng(Invoke(W, "TargetRpm", 100.0F, 35.0F, 80.0F, 100.0F)))
                  ' Ten degrees cooler ambient raises Psi at Tcontrol to 0.3: 90 now maps to 0.4.
                  Assert.Equal(2333.3F, CSng(Invoke(W, "TargetRpm", 90.0F, 25.0F, 80.0F, 100.0F)), 0)
                  W.Dispose()
