@@ -205,11 +205,17 @@ Public Module Device
     End Function
 
     ''' <summary>
-    ''' Runs the child test that Variable names (Job12Child by FINISH_INI) in its own process (KillMe
-    ''' ends a process with End), with its own home folder, registry and controller state file, and
-    ''' waits for it.
+    ''' Writes the controller's first settings to Home's settings.ini, then runs the child test that
+    ''' Variable names (Job12Child by FINISH_INI) in its own process (KillMe ends a process with End),
+    ''' with Home as its home folder, registry and controller state file, and waits for it.
     ''' </summary>
-    Public Function FinishInChild(ByVal Home As String, ByVal Ini As String, Optional ByVal Variable As String = "FINISH_INI") As Diagnostics.Process
+    Public Function FinishInChild(ByVal Home As String, Optional ByVal Variable As String = "FINISH_INI") As Diagnostics.Process
+        Dim Ini As String = IO.Path.Combine(Home, "settings.ini")
+        IO.Directory.CreateDirectory(Home)
+        OnUi(Sub()
+                 Restore()
+                 WriteConfig(Ini)
+             End Sub)
         Dim Key As String = IO.Path.Combine(Home, ".mono/registry/CurrentUser/control panel/desktop")
         IO.Directory.CreateDirectory(Key)
         IO.File.WriteAllText(IO.Path.Combine(Key, "values.xml"), "<values><value name=""ScreenSaveActive"" type=""string"">1</value></values>")
