@@ -475,7 +475,7 @@ Partial Public Class frmWizard
         Me.GridBoxF2 = New TextBox With {.Bounds = New Rectangle(180, 225, 62, 20), .Enabled = False}
         Me.GridBoxF3 = New TextBox With {.Bounds = New Rectangle(250, 225, 62, 20), .Enabled = False}
         Me.GridBoxF4 = New TextBox With {.Bounds = New Rectangle(320, 225, 62, 20), .Enabled = False}
-        Me.GridboxF5 = New TextBox With {.Bounds = New Rectangle(390, 225, 62, 20), .Enabled = False}
+        Me.GridBoxF5 = New TextBox With {.Bounds = New Rectangle(390, 225, 62, 20), .Enabled = False}
         Me.GridBoxF6 = New TextBox With {.Bounds = New Rectangle(460, 225, 62, 20), .Enabled = False}
         Me.GridBoxF7 = New TextBox With {.Bounds = New Rectangle(530, 225, 62, 20), .Enabled = False}
         Me.GridBoxF8 = New TextBox With {.Bounds = New Rectangle(600, 225, 62, 20), .Enabled = False}
@@ -490,7 +490,7 @@ Partial Public Class frmWizard
         Me.GridBoxH1 = New TextBox With {.Bounds = New Rectangle(110, 279, 62, 20), .Enabled = False}
         Me.GridBoxH2 = New TextBox With {.Bounds = New Rectangle(180, 279, 62, 20), .Enabled = False}
         Me.GridBoxH3 = New TextBox With {.Bounds = New Rectangle(250, 279, 62, 20), .Enabled = False}
-        Me.GridboxH4 = New TextBox With {.Bounds = New Rectangle(320, 279, 62, 20), .Enabled = False}
+        Me.GridBoxH4 = New TextBox With {.Bounds = New Rectangle(320, 279, 62, 20), .Enabled = False}
         Me.GridBoxH5 = New TextBox With {.Bounds = New Rectangle(390, 279, 62, 20), .Enabled = False}
         Me.GridBoxH6 = New TextBox With {.Bounds = New Rectangle(460, 279, 62, 20), .Enabled = False}
         Me.GridBoxH7 = New TextBox With {.Bounds = New Rectangle(530, 279, 62, 20), .Enabled = False}
@@ -807,9 +807,9 @@ Partial Public Class frmWizard
             Me.GridBoxC3, Me.GridBoxC4, Me.GridBoxC5, Me.GridBoxC6, Me.GridBoxC7, Me.GridBoxC8, Me.GridBoxD1, Me.GridBoxD2, _
             Me.GridBoxD3, Me.GridBoxD4, Me.GridBoxD5, Me.GridBoxD6, Me.GridBoxD7, Me.GridBoxD8, Me.GridBoxE1, Me.GridBoxE2, _
             Me.GridBoxE3, Me.GridBoxE4, Me.GridBoxE5, Me.GridBoxE6, Me.GridBoxE7, Me.GridBoxE8, Me.GridBoxF1, Me.GridBoxF2, _
-            Me.GridBoxF3, Me.GridBoxF4, Me.GridboxF5, Me.GridBoxF6, Me.GridBoxF7, Me.GridBoxF8, Me.GridBoxG1, Me.GridBoxG2, _
+            Me.GridBoxF3, Me.GridBoxF4, Me.GridBoxF5, Me.GridBoxF6, Me.GridBoxF7, Me.GridBoxF8, Me.GridBoxG1, Me.GridBoxG2, _
             Me.GridBoxG3, Me.GridBoxG4, Me.GridBoxG5, Me.GridBoxG6, Me.GridBoxG7, Me.GridBoxG8, Me.GridBoxH1, Me.GridBoxH2, _
-            Me.GridBoxH3, Me.GridboxH4, Me.GridBoxH5, Me.GridBoxH6, Me.GridBoxH7, Me.GridBoxH8, Me.GridBoxI1, Me.GridBoxI2, _
+            Me.GridBoxH3, Me.GridBoxH4, Me.GridBoxH5, Me.GridBoxH6, Me.GridBoxH7, Me.GridBoxH8, Me.GridBoxI1, Me.GridBoxI2, _
             Me.GridBoxI3, Me.GridBoxI4, Me.GridBoxI5, Me.GridBoxI6, Me.GridBoxI7, Me.GridBoxI8, Me.GridBoxJ1, Me.GridBoxJ2, _
             Me.GridBoxJ3, Me.GridBoxJ4, Me.GridBoxJ5, Me.GridBoxJ6, Me.GridBoxJ7, Me.GridBoxJ8, Me.GridBoxK1, Me.GridBoxK2, _
             Me.GridBoxK3, Me.GridBoxK4, Me.GridBoxK5, Me.GridBoxK6, Me.GridBoxK7, Me.GridBoxK8, Me.GridBoxL1, Me.GridBoxL2, _

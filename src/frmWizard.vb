@@ -244,11 +244,7 @@ Partial Public Class frmWizard
     Friend WithEvents GridBoxH7 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxH6 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxH5 As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' Visual Basic identifiers are case-insensitive, so GridboxH4 and GridBoxH4 name this same
-    ''' field. A case-sensitive text search will miss some uses.
-    ''' </summary>
-    Friend WithEvents GridboxH4 As System.Windows.Forms.TextBox
+    Friend WithEvents GridBoxH4 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxH3 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxH2 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxH1 As System.Windows.Forms.TextBox
@@ -263,10 +259,7 @@ Partial Public Class frmWizard
     Friend WithEvents GridBoxF8 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxF7 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxF6 As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' GridboxF5 and GridBoxF5 are one field; Visual Basic ignores the case difference.
-    ''' </summary>
-    Friend WithEvents GridboxF5 As System.Windows.Forms.TextBox
+    Friend WithEvents GridBoxF5 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxF4 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxF3 As System.Windows.Forms.TextBox
     Friend WithEvents GridBoxF2 As System.Windows.Forms.TextBox
