@@ -15,10 +15,6 @@ Partial Public Class frmWizard
 
     Private components As System.ComponentModel.IContainer
 
-    ''' <summary>
-    ''' WithEvents ties each Handles clause to whatever instance the field holds. Assigning a new
-    ''' control re-hooks its handlers, and assigning Nothing drops them.
-    ''' </summary>
     Friend WithEvents pnlTempSettings As System.Windows.Forms.Panel
     Friend WithEvents lblTitle1 As System.Windows.Forms.Label
     Friend WithEvents BackButton As System.Windows.Forms.Button
@@ -87,10 +83,6 @@ Partial Public Class frmWizard
     Friend WithEvents Sensor4TempLimit As System.Windows.Forms.TextBox
     Friend WithEvents Sensor3TempLabel As System.Windows.Forms.Label
     Friend WithEvents Sensor3TempLimit As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' Windows Forms timers raise Tick on the UI thread, so handlers can touch controls directly. A
-    ''' long-running Tick holds up painting and input until it returns.
-    ''' </summary>
     Friend WithEvents FadeTimer As System.Windows.Forms.Timer
     Friend WithEvents pnlFCSettings As System.Windows.Forms.Panel
     Friend WithEvents Label22 As System.Windows.Forms.Label
@@ -557,9 +549,6 @@ Partial Public Class frmWizard
     Friend WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents DTSAmbTemp As System.Windows.Forms.TextBox
     Friend WithEvents DTSFanSpeed As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' Ticks on the UI thread, like FadeTimer.
-    ''' </summary>
     Friend WithEvents DTSTimer As System.Windows.Forms.Timer
     Friend WithEvents Label12 As System.Windows.Forms.Label
     Friend WithEvents Label11 As System.Windows.Forms.Label
@@ -631,10 +620,6 @@ Partial Public Class frmWizard
     Friend WithEvents DTSLogFileLabel As System.Windows.Forms.Label
     Friend WithEvents DTSLogFile As System.Windows.Forms.TextBox
     Friend WithEvents TextBox1 As System.Windows.Forms.TextBox
-    ''' <summary>
-    ''' Ticks on the UI thread, like FadeTimer; a Tick does not start while an earlier handler is
-    ''' still running.
-    ''' </summary>
     Friend WithEvents PlotSampleTimer As System.Windows.Forms.Timer
     Friend WithEvents Label46 As System.Windows.Forms.Label
     Friend WithEvents Label44 As System.Windows.Forms.Label
@@ -647,34 +632,16 @@ Partial Public Class frmWizard
     Friend WithEvents PictureBox6 As System.Windows.Forms.PictureBox
     Friend WithEvents Label113 As System.Windows.Forms.Label
 
-    ''' <summary>
-    ''' Public like the two PWM Declares. The window handle is taken as a 32-bit Integer, and dwTime
-    ''' is the animation length in milliseconds.
-    ''' </summary>
     Public Declare Auto Function AnimateWindow Lib "User32" (ByVal hWnd As Integer, ByVal dwTime As Integer, ByVal dwFlags As Integer) As Boolean
 
-    ''' <summary>
-    ''' Public as well. Visual Basic Declares save the last Win32 error after each call, and that
-    ''' saved value is what Marshal.GetLastWin32Error returns; Marshal is imported at the top of the
-    ''' file.
-    ''' </summary>
     Declare Function GetLastError Lib "kernel32" () As Integer
 
-    ''' <summary>
-    ''' Windows finds QstTune.dll through its normal search when the first of these functions is
-    ''' called, not when the form loads. If the DLL is absent, that first call throws
-    ''' DllNotFoundException. If an export is missing, it throws EntryPointNotFoundException.
-    ''' </summary>
     Private Declare Function GetTempCount Lib "QstTune.dll" () As Integer
     Private Declare Function GetTempUsage Lib "QstTune.dll" (ByVal Index As Integer) As Integer
     Private Declare Function GetPWMCount Lib "QstTune.dll" () As Integer
     Private Declare Function GetPWMUsage Lib "QstTune.dll" (ByVal Index As Integer) As Integer
     Private Declare Function GetFanCount Lib "QstTune.dll" () As Integer
     Private Declare Function GetFanUsage Lib "QstTune.dll" (ByVal Index As Integer) As Integer
-    ''' <summary>
-    ''' Every Boolean result from these Declares is read as a 4-byte Win32 BOOL, so any nonzero
-    ''' return counts as True.
-    ''' </summary>
     Private Declare Function PutConfig Lib "QstTune.dll" () As Boolean
     Private Declare Function NeedUpdate Lib "QstTune.dll" () As Boolean
     Private Declare Function NeedWrite Lib "QstTune.dll" () As Boolean
@@ -689,30 +656,16 @@ Partial Public Class frmWizard
     ''' </summary>
     Private Declare Function WriteConfig Lib "QstTune.dll" (ByVal INIFile As String) As Boolean
     Private Declare Function StopMaxPower Lib "QstTune.dll" () As Boolean
-    ''' <summary>
-    ''' Limits are Singles both ways, here and in SetTempLimit.
-    ''' </summary>
     Private Declare Function GetTempLimit Lib "QstTune.dll" (ByVal Index As Integer) As Single
-    ''' <summary>
-    ''' Unlike their neighbours, these two have no access modifier, and a Declare without one is
-    ''' Public. Code outside this form can therefore drive a PWM output directly.
-    ''' </summary>
     Declare Function SetPWMAuto Lib "QstTune.dll" (ByVal Index As Integer) As Boolean
     Declare Function SetPWMDuty Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Single) As Boolean
     Private Declare Function GetPWMWeighting Lib "QstTune.dll" (ByVal Index As Integer, ByVal TempIndex As Integer) As Single
-    ''' <summary>
-    ''' Index and Temp are passed in the same order as GetPWMWeighting's Index and TempIndex, and
-    ''' the weight is a Single both ways.
-    ''' </summary>
     Private Declare Function SetPWMWeighting Lib "QstTune.dll" (ByVal Index As Integer, ByVal Temp As Integer, ByVal Weight As Single) As Boolean
     ''' <summary>
     ''' The log path uses the same ANSI, ByVal string marshalling as ReadConfig. Append goes by
     ''' value as a 4-byte Win32 BOOL and Rate as a 32-bit integer.
     ''' </summary>
     Private Declare Function BeginLogging Lib "QstTune.dll" (ByVal LogFile As String, ByVal Append As Boolean, ByVal Rate As Integer) As Boolean
-    ''' <summary>
-    ''' BeginLogging, EndLogging and IsLogging form one set.
-    ''' </summary>
     Private Declare Function EndLogging Lib "QstTune.dll" () As Boolean
     Private Declare Function GetTempKp Lib "QstTune.dll" (ByVal Index As Integer) As Single
     Private Declare Function GetTempKi Lib "QstTune.dll" (ByVal Index As Integer) As Single
@@ -729,16 +682,10 @@ Partial Public Class frmWizard
     Private Declare Function GetCPUTcontrol Lib "QstTune.dll" () As Single
     Private Declare Function GetPWMMode Lib "QstTune.dll" (ByVal Index As Integer) As Integer
     Private Declare Function GetPWMFrequency Lib "QstTune.dll" (ByVal Index As Integer) As Integer
-    ''' <summary>
-    ''' Works as a set with StopMaxPower and IsMaxPower.
-    ''' </summary>
     Private Declare Function StartMaxPower Lib "QstTune.dll" (ByVal Power As Integer) As Boolean
     Private Declare Function SetFanUsage Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Integer) As Boolean
     Private Declare Function SetPWMUsage Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Integer) As Boolean
     Private Declare Function SetTempUsage Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Integer) As Boolean
-    ''' <summary>
-    ''' Pairs with ReenableTemp below.
-    ''' </summary>
     Private Declare Function DisableTemp Lib "QstTune.dll" (ByVal index As Integer) As Boolean
     Private Declare Function ReenableTemp Lib "QstTune.dll" (ByVal index As Integer) As Boolean
     Private Declare Function IsMaxPower Lib "QstTune.dll" () As Boolean
@@ -760,10 +707,6 @@ Partial Public Class frmWizard
     Private Declare Function DtsActive Lib "QstTune.dll" () As Boolean
     Private Declare Function DtsFromFile Lib "QstTune.dll" () As Boolean
 
-    ''' <summary>
-    ''' This Dts group parallels the general PutConfig, NeedUpdate, NeedWrite, ReadConfig and
-    ''' WriteConfig calls.
-    ''' </summary>
     Private Declare Function GetDtsConfig Lib "QstTune.dll" () As Boolean
     Private Declare Function PutDtsConfig Lib "QstTune.dll" () As Boolean
     Private Declare Function NeedDtsUpdate Lib "QstTune.dll" () As Boolean
@@ -808,20 +751,11 @@ Partial Public Class frmWizard
     Private Declare Function SetDtsTcOffset Lib "QstTune.dll" (ByVal Param As Single) As Boolean
     Private Declare Function SetDtsTmOffset Lib "QstTune.dll" (ByVal Param As Single) As Boolean
     Private Declare Function SetDtsPtPsi Lib "QstTune.dll" (ByVal Index As Integer, ByVal Psi As Single) As Boolean
-    ''' <summary>
-    ''' The second argument is an Integer, matching GetDtsPtRpm's return type, while SetDtsPtPsi
-    ''' takes a Single. With Option Strict Off a Single can still be passed here and is rounded half
-    ''' to even, so 1500.5 arrives as 1500.
-    ''' </summary>
     Private Declare Function SetDtsPtRpm Lib "QstTune.dll" (ByVal Index As Integer, ByVal Psi As Integer) As Boolean
 
     ' Stability testing parameters
     '
     Public Const STABLE_WINDOW_SIZE As Integer = 120
-    ''' <summary>
-    ''' Declared as an Integer, but -1000 converts exactly to Single, so comparing it with a Single
-    ''' reading is an exact test.
-    ''' </summary>
     Public Const READING_UNAVAILABLE As Integer = -1000
     ''' <summary>
     ''' 720 is six times STABLE_WINDOW_SIZE, so a timeout allows six full windows of samples.
@@ -836,7 +770,7 @@ Partial Public Class frmWizard
     Public Const PWM_STABLE_SLOPE As Single = 0.01
     Public Const PWM_STABLE_STDEV As Single = 0.1
 
-    'Dts proportional gain ranges 
+    'Gain scales and ranges
     '
     Public Const PSCALE As Integer = 100
     ''' <summary>
@@ -848,10 +782,6 @@ Partial Public Class frmWizard
     ''' DSCALE is coarser: KDMIN to KDMAX becomes 500 to 12000, so Kd resolves only to 0.1.
     ''' </summary>
     Public Const DSCALE As Integer = 10
-    ''' <summary>
-    ''' Despite the block heading, these limits cover the integral and derivative gains too. Each
-    ''' pair is a closed range: Kp spans 12 to 1, Ki 10 to 1 and Kd 24 to 1.
-    ''' </summary>
     Public Const KPMIN As Single = 0.25
     Public Const KPMAX As Single = 3.0
     Public Const KIMIN As Single = 1.5
@@ -859,30 +789,17 @@ Partial Public Class frmWizard
     Public Const KDMIN As Single = 50.0
     Public Const KDMAX As Single = 1200.0
 
-    ''' <summary>
-    ''' Fields start at their type defaults: this flag is False, the counters and indices below
-    ''' start at 0, and the arrays and stream start as Nothing.
-    ''' </summary>
     Private OKToWrite As Boolean '                          OK to Write bit
 
     Private TimerCount As Integer '                         Timer tick counter               
 
     Private CurrentPage As Integer '                        The current page displayed on the form    
 
-    ''' <summary>
-    ''' Grid, PWMBox, Acoustics, MaxPWM and the database and buffer arrays below are declared
-    ''' without bounds. They stay Nothing until assigned or ReDimmed, and indexing one before that
-    ''' throws NullReferenceException.
-    ''' </summary>
     Private Grid(,) As TextBox '                            Weighting Table
     Private PWMBox(,) As TextBox '                          Weighting Table: index to Power Matrix
     Private Acoustics() As TextBox '                        Fan accoustics column
     Private MaxPWM() As TextBox '                           Fan minimum power at normal temp column
 
-    ''' <summary>
-    ''' Public, unlike SensorCount and FanCount, so other types can read or change the fan
-    ''' controller count.
-    ''' </summary>
     Public FCCount As Integer  '               Number of fan controllers
     Private SensorCount As Integer '           Number of temp sensors         (one is CPU)
     Private FanCount As Integer '              Number of fans
@@ -903,9 +820,6 @@ Partial Public Class frmWizard
 
     Private FreshSample As Boolean '                   Used to trigger a gui update after data is read during aging
 
-    ''' <summary>
-    ''' Integer, the same type StartMaxPower takes for its Power argument.
-    ''' </summary>
     Private OptimalPower As Integer '           Power level retrieved from calculate()
 
     Private TempBuffer(,) As Single '                  Data Buffer for temp measurement during stability testing
@@ -938,14 +852,7 @@ Partial Public Class frmWizard
     ' DTS configuration variables: 
     '
     Private DtsAssocFan As Integer '           The fan controller assigned for this DTS
-    ''' <summary>
-    ''' Integer, like GetDtsAmbTempMon's result and SetDtsAmbTempMon's argument.
-    ''' </summary>
     Private DtsAmbTempSensor As Integer '      The ambient air sensor 
-    ''' <summary>
-    ''' Single, matching GetCPUTcontrol's result. CpuTthrottle likewise matches GetCPUTthrottle,
-    ''' while Tthrottle below is an Integer.
-    ''' </summary>
     Private CpuTcontrol As Single '            The CPUTControl as reported by ACPI
     Private CpuTthrottle As Single '           Temperature at which the CPU will throttle 
 
@@ -964,10 +871,6 @@ Partial Public Class frmWizard
     ' Temp limit and throttle limit 
     ' 
     Private TLimit As Integer
-    ''' <summary>
-    ''' Option Strict Off lets a Single such as CpuTthrottle be assigned to this Integer. The
-    ''' conversion rounds half to even, so 98.5 becomes 98 and 99.5 becomes 100.
-    ''' </summary>
     Private Tthrottle As Integer '                       Temperature at which the CPU throttles
 
     Private CurrentTempBox As Integer '                 Current box for temperature/fan selection
@@ -978,10 +881,6 @@ Partial Public Class frmWizard
 
     Private WeightLimit As Single
 
-    ''' <summary>
-    ''' StreamWriter buffers its output, so log lines reach the disk only on Flush, Close or
-    ''' Dispose. The file stays open for as long as this writer holds it.
-    ''' </summary>
     Private stream As System.IO.StreamWriter '    For DTS Log File
 
 #End Region
