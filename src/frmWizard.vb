@@ -658,7 +658,7 @@ Partial Public Class frmWizard
     Private Declare Function StopMaxPower Lib "QstTune.dll" () As Boolean
     Private Declare Function GetTempLimit Lib "QstTune.dll" (ByVal Index As Integer) As Single
     Declare Function SetPWMAuto Lib "QstTune.dll" (ByVal Index As Integer) As Boolean
-    Declare Function SetPWMDuty Lib "QstTune.dll" (ByVal Index As Integer, ByVal Usage As Single) As Boolean
+    Declare Function SetPWMDuty Lib "QstTune.dll" (ByVal Index As Integer, ByVal Duty As Single) As Boolean
     Private Declare Function GetPWMWeighting Lib "QstTune.dll" (ByVal Index As Integer, ByVal TempIndex As Integer) As Single
     Private Declare Function SetPWMWeighting Lib "QstTune.dll" (ByVal Index As Integer, ByVal Temp As Integer, ByVal Weight As Single) As Boolean
     ''' <summary>
@@ -751,7 +751,7 @@ Partial Public Class frmWizard
     Private Declare Function SetDtsTcOffset Lib "QstTune.dll" (ByVal Param As Single) As Boolean
     Private Declare Function SetDtsTmOffset Lib "QstTune.dll" (ByVal Param As Single) As Boolean
     Private Declare Function SetDtsPtPsi Lib "QstTune.dll" (ByVal Index As Integer, ByVal Psi As Single) As Boolean
-    Private Declare Function SetDtsPtRpm Lib "QstTune.dll" (ByVal Index As Integer, ByVal Psi As Integer) As Boolean
+    Private Declare Function SetDtsPtRpm Lib "QstTune.dll" (ByVal Index As Integer, ByVal Rpm As Integer) As Boolean
 
     ' Stability testing parameters
     '
