@@ -17,42 +17,42 @@ Partial Public Class frmWizard
             Sensor10Use.Enabled = True
             Sensor10TempLimit.Enabled = True
             Sensor10TempLabel.Enabled = True
-            If (FC1Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC1Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ1.Enabled = True
             End If
 
-            If (FC2Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC2Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ2.Enabled = True
             End If
 
-            If (FC3Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC3Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ3.Enabled = True
             End If
 
-            If (FC4Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC4Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ4.Enabled = True
             End If
 
-            If (FC5Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC5Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ5.Enabled = True
             End If
 
-            If (FC6Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC6Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ6.Enabled = True
             End If
 
-            If (FC7Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC7Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ7.Enabled = True
             End If
 
-            If (FC8Enable.Checked And TemperatureDB(DSCALE).Response) Then
+            If (FC8Enable.Checked And TemperatureDB(10).Response) Then
                 GridBoxJ8.Enabled = True
             End If
 
             ' The chart channel is shown only for a responding sensor, but it is hidden
             ' unconditionally when the sensor is disabled.
-            If TemperatureDB(DSCALE).Response Then frmPlot.Temperature.Channel(9).Visible = True
-            If TemperatureDB(DSCALE).Response Then frmPlot.Temperature.Channel(9).VisibleInLegend = True
+            If TemperatureDB(10).Response Then frmPlot.Temperature.Channel(9).Visible = True
+            If TemperatureDB(10).Response Then frmPlot.Temperature.Channel(9).VisibleInLegend = True
             ' The device is told only when OKToWrite is True, so toggling while it is False
             ' changes the form and chart alone.
             If OKToWrite = True Then ReenableTemp(9)
@@ -114,9 +114,9 @@ Partial Public Class frmWizard
                 GridBoxK8.Enabled = True
             End If
 
-            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(DSCALE).Visible = True
-            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(DSCALE).VisibleInLegend = True
-            If OKToWrite = True Then ReenableTemp(DSCALE)
+            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(10).Visible = True
+            If TemperatureDB(11).Response Then frmPlot.Temperature.Channel(10).VisibleInLegend = True
+            If OKToWrite = True Then ReenableTemp(10)
         ElseIf Sensor11Enable.Checked = False Then
             Sensor11Label1.Enabled = False
             Sensor11Label2.Enabled = False
@@ -131,9 +131,9 @@ Partial Public Class frmWizard
             GridBoxK6.Enabled = False
             GridBoxK7.Enabled = False
             GridBoxK8.Enabled = False
-            frmPlot.Temperature.Channel(DSCALE).Visible = False
-            frmPlot.Temperature.Channel(DSCALE).VisibleInLegend = False
-            If OKToWrite = True Then DisableTemp(DSCALE)
+            frmPlot.Temperature.Channel(10).Visible = False
+            frmPlot.Temperature.Channel(10).VisibleInLegend = False
+            If OKToWrite = True Then DisableTemp(10)
         End If
     End Sub
     Private Sub Sensor12Enable_CheckedChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Sensor12Enable.CheckedChanged
