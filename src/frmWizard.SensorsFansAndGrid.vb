@@ -840,7 +840,7 @@ Partial Public Class frmWizard
                     ' The unrounded value is written, but the cell is redisplayed to a whole
                     ' percent, so 45.6 shows as "46 %". This happens only after a successful
                     ' write. With OKToWrite False the text stays as typed.
-                    Grid(CurrentBoxX, CurrentBoxY).Text = Convert.ToString(FormatNumber(TestSingle, 0)) & " %"
+                    Grid(CurrentBoxX, CurrentBoxY).Text = FormatNumber(TestSingle, 0) & " %"
                 Else
                     MsgBox("Error writing new PWM weighting to memory")
                 End If
