@@ -817,7 +817,7 @@ Partial Public Class frmWizard
     End Sub
     Private Sub GridBox_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        Dim testx, testy As Integer
+        Dim BoxX, BoxY As Integer
         Dim min, max As Integer
         Dim Converted As String
         Dim TestSingle As Single
@@ -848,18 +848,18 @@ Partial Public Class frmWizard
 
         Else
             'a problem exists so gen error message
-            testx = CurrentBoxX
-            testy = CurrentBoxY
+            BoxX = CurrentBoxX
+            BoxY = CurrentBoxY
             CopyOldText = OldText
             MsgBox("New weighting value is invalid." & vbCr & vbCr & _
             "Expecting a temperature between " & min & "% and " & max & "%", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
             'return focus to the input box
-            Grid(testx, testy).Focus()
+            Grid(BoxX, BoxY).Focus()
             ' Focus is returned first, then the old text is restored and fully selected, so typing
             ' replaces it rather than appending to it.
-            Grid(testx, testy).Text = CopyOldText
-            Grid(testx, testy).Select(0, CopyOldText.Length)
+            Grid(BoxX, BoxY).Text = CopyOldText
+            Grid(BoxX, BoxY).Select(0, CopyOldText.Length)
             Exit Sub
         End If
 exitsub:
@@ -867,7 +867,7 @@ exitsub:
     End Sub
     Private Sub PWMBox_LostFocus(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs)
 
-        Dim testx, testy As Integer
+        Dim BoxX, BoxY As Integer
         Dim SingleValue As Single
         Dim CopyOldText As String
         ' Fired is set just before each validation message box and left set on exit, so the
@@ -898,15 +898,15 @@ exitsub:
                         ' 50, a min of 50 is accepted and 51 is rejected.
                         If (SingleValue > GetPWMDutyOn(CurrentBoxX - 1)) Then
                             Fired = True
-                            testx = CurrentBoxX
-                            testy = CurrentBoxY
+                            BoxX = CurrentBoxX
+                            BoxY = CurrentBoxY
                             CopyOldText = OldText
                             MsgBox("New Min Duty Cycle value must be <= On Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                             'return focus to the input box
-                            PWMBox(testx, testy).Focus()
-                            PWMBox(testx, testy).Text = CopyOldText
-                            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                            PWMBox(BoxX, BoxY).Focus()
+                            PWMBox(BoxX, BoxY).Text = CopyOldText
+                            PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                             Exit Sub
                         End If
                     End If
@@ -914,15 +914,15 @@ exitsub:
                     'Make sure min PWM is lower than max PWM
                     If (SingleValue >= GetPWMDutyMax(CurrentBoxX - 1)) Then
                         Fired = True
-                        testx = CurrentBoxX
-                        testy = CurrentBoxY
+                        BoxX = CurrentBoxX
+                        BoxY = CurrentBoxY
                         CopyOldText = OldText
                         MsgBox("New Min Duty Cycle value must be <= Max Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                         'return focus to the input box
-                        PWMBox(testx, testy).Focus()
-                        PWMBox(testx, testy).Text = CopyOldText
-                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        PWMBox(BoxX, BoxY).Focus()
+                        PWMBox(BoxX, BoxY).Text = CopyOldText
+                        PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                         Exit Sub
                     End If
 
@@ -938,30 +938,30 @@ exitsub:
                     'Make sure on PWM is between min and max PWM.
                     If (SingleValue < GetPWMDutyMin(CurrentBoxX - 1)) Then
                         Fired = True
-                        testx = CurrentBoxX
-                        testy = CurrentBoxY
+                        BoxX = CurrentBoxX
+                        BoxY = CurrentBoxY
                         CopyOldText = OldText
                         MsgBox("New On Duty Cycle value must be >= Min Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                         'return focus to the input box
-                        PWMBox(testx, testy).Focus()
-                        PWMBox(testx, testy).Text = CopyOldText
-                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        PWMBox(BoxX, BoxY).Focus()
+                        PWMBox(BoxX, BoxY).Text = CopyOldText
+                        PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                         Exit Sub
                     Else
                         ' A value equal to max is rejected here, so on must stay strictly below
                         ' max.
                         If (SingleValue >= GetPWMDutyMax(CurrentBoxX - 1)) Then
                             Fired = True
-                            testx = CurrentBoxX
-                            testy = CurrentBoxY
+                            BoxX = CurrentBoxX
+                            BoxY = CurrentBoxY
                             CopyOldText = OldText
                             MsgBox("New On Duty Cycle value must be <= Max Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                             'return focus to the input box
-                            PWMBox(testx, testy).Focus()
-                            PWMBox(testx, testy).Text = CopyOldText
-                            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                            PWMBox(BoxX, BoxY).Focus()
+                            PWMBox(BoxX, BoxY).Text = CopyOldText
+                            PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                             Exit Sub
                         End If
                     End If
@@ -977,15 +977,15 @@ exitsub:
                     'Make sure max PWM is higher than min PWM
                     If (SingleValue <= GetPWMDutyMin(CurrentBoxX - 1)) Then
                         Fired = True
-                        testx = CurrentBoxX
-                        testy = CurrentBoxY
+                        BoxX = CurrentBoxX
+                        BoxY = CurrentBoxY
                         CopyOldText = OldText
                         MsgBox("New Max Duty Cycle value must be >= Min Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                         'return focus to the input box
-                        PWMBox(testx, testy).Focus()
-                        PWMBox(testx, testy).Text = CopyOldText
-                        PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                        PWMBox(BoxX, BoxY).Focus()
+                        PWMBox(BoxX, BoxY).Text = CopyOldText
+                        PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                         Exit Sub
                     Else
                         'Make sure max PWM is higher than on PWM in on/off mode.
@@ -994,15 +994,15 @@ exitsub:
                             ' rejected.
                             If (SingleValue <= GetPWMDutyOn(CurrentBoxX - 1)) Then
                                 Fired = True
-                                testx = CurrentBoxX
-                                testy = CurrentBoxY
+                                BoxX = CurrentBoxX
+                                BoxY = CurrentBoxY
                                 CopyOldText = OldText
                                 MsgBox("New Max Duty Cycle value must be >= On Duty Cycle Value", MsgBoxStyle.SystemModal Or MsgBoxStyle.Information)
 
                                 'return focus to the input box
-                                PWMBox(testx, testy).Focus()
-                                PWMBox(testx, testy).Text = CopyOldText
-                                PWMBox(testx, testy).Select(0, CopyOldText.Length)
+                                PWMBox(BoxX, BoxY).Focus()
+                                PWMBox(BoxX, BoxY).Text = CopyOldText
+                                PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
                                 Exit Sub
                             End If
                         End If
@@ -1023,8 +1023,8 @@ exitsub:
             Fired = True
             ' The box coordinates and OldText are copied before the message box, so a GotFocus on
             ' another box while it is shown cannot redirect the restore.
-            testx = CurrentBoxX
-            testy = CurrentBoxY
+            BoxX = CurrentBoxX
+            BoxY = CurrentBoxY
             CopyOldText = OldText
             ' CheckBoxData has already rejected the text, so a value that parses is reported as
             ' out of range: a negative one as below 0, anything else as above 100.
@@ -1039,9 +1039,9 @@ exitsub:
             End If
 
             'return focus to the input box
-            PWMBox(testx, testy).Focus()
-            PWMBox(testx, testy).Text = CopyOldText
-            PWMBox(testx, testy).Select(0, CopyOldText.Length)
+            PWMBox(BoxX, BoxY).Focus()
+            PWMBox(BoxX, BoxY).Text = CopyOldText
+            PWMBox(BoxX, BoxY).Select(0, CopyOldText.Length)
             Exit Sub
         End If
 
