@@ -147,7 +147,7 @@ Partial Public Class frmWizard
     Private Sub TempLimit_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Sensor1TempLimit.LostFocus, Sensor2TempLimit.LostFocus, Sensor3TempLimit.LostFocus, Sensor4TempLimit.LostFocus, Sensor5TempLimit.LostFocus, _
             Sensor6TempLimit.LostFocus, Sensor7TempLimit.LostFocus, Sensor8TempLimit.LostFocus, Sensor9TempLimit.LostFocus, Sensor10TempLimit.LostFocus, _
             Sensor11TempLimit.LostFocus, Sensor12TempLimit.LostFocus
-        Dim NewText As String
+        Dim CopyOldText As String
         Dim PassMin As Single
         Dim PassMax As Single
         Dim PassText As String
@@ -194,7 +194,7 @@ Partial Public Class frmWizard
                 ' message.
                 Fired = True
                 PassBox = CurrentTempBox
-                NewText = OldText
+                CopyOldText = OldText
                 MsgBox("New Temperature value is invalid." & vbCr & vbCr & "Expecting a temperature between " & PassMin & _
                     " and " & PassMax & " degrees C", MsgBoxStyle.Information Or MsgBoxStyle.SystemModal)
 
@@ -204,52 +204,52 @@ Partial Public Class frmWizard
                         ' user lands back in the rejected box with its last accepted value ready
                         ' to overwrite.
                         Sensor1TempLimit.Focus()
-                        Sensor1TempLimit.Text = NewText
-                        Sensor1TempLimit.Select(0, NewText.Length)
+                        Sensor1TempLimit.Text = CopyOldText
+                        Sensor1TempLimit.Select(0, CopyOldText.Length)
                     Case 2
                         Sensor2TempLimit.Focus()
-                        Sensor2TempLimit.Text = NewText
-                        Sensor2TempLimit.Select(0, NewText.Length)
+                        Sensor2TempLimit.Text = CopyOldText
+                        Sensor2TempLimit.Select(0, CopyOldText.Length)
                     Case 3
                         Sensor3TempLimit.Focus()
-                        Sensor3TempLimit.Text = NewText
-                        Sensor3TempLimit.Select(0, NewText.Length)
+                        Sensor3TempLimit.Text = CopyOldText
+                        Sensor3TempLimit.Select(0, CopyOldText.Length)
                     Case 4
                         Sensor4TempLimit.Focus()
-                        Sensor4TempLimit.Text = NewText
-                        Sensor4TempLimit.Select(0, NewText.Length)
+                        Sensor4TempLimit.Text = CopyOldText
+                        Sensor4TempLimit.Select(0, CopyOldText.Length)
                     Case 5
                         Sensor5TempLimit.Focus()
-                        Sensor5TempLimit.Text = NewText
-                        Sensor5TempLimit.Select(0, NewText.Length)
+                        Sensor5TempLimit.Text = CopyOldText
+                        Sensor5TempLimit.Select(0, CopyOldText.Length)
                     Case 6
                         Sensor6TempLimit.Focus()
-                        Sensor6TempLimit.Text = NewText
-                        Sensor6TempLimit.Select(0, NewText.Length)
+                        Sensor6TempLimit.Text = CopyOldText
+                        Sensor6TempLimit.Select(0, CopyOldText.Length)
                     Case 7
                         Sensor7TempLimit.Focus()
-                        Sensor7TempLimit.Text = NewText
-                        Sensor7TempLimit.Select(0, NewText.Length)
+                        Sensor7TempLimit.Text = CopyOldText
+                        Sensor7TempLimit.Select(0, CopyOldText.Length)
                     Case 8
                         Sensor8TempLimit.Focus()
-                        Sensor8TempLimit.Text = NewText
-                        Sensor8TempLimit.Select(0, NewText.Length)
+                        Sensor8TempLimit.Text = CopyOldText
+                        Sensor8TempLimit.Select(0, CopyOldText.Length)
                     Case 9
                         Sensor9TempLimit.Focus()
-                        Sensor9TempLimit.Text = NewText
-                        Sensor9TempLimit.Select(0, NewText.Length)
+                        Sensor9TempLimit.Text = CopyOldText
+                        Sensor9TempLimit.Select(0, CopyOldText.Length)
                     Case 10
                         Sensor10TempLimit.Focus()
-                        Sensor10TempLimit.Text = NewText
-                        Sensor10TempLimit.Select(0, NewText.Length)
+                        Sensor10TempLimit.Text = CopyOldText
+                        Sensor10TempLimit.Select(0, CopyOldText.Length)
                     Case 11
                         Sensor11TempLimit.Focus()
-                        Sensor11TempLimit.Text = NewText
-                        Sensor11TempLimit.Select(0, NewText.Length)
+                        Sensor11TempLimit.Text = CopyOldText
+                        Sensor11TempLimit.Select(0, CopyOldText.Length)
                     Case 12
                         Sensor12TempLimit.Focus()
-                        Sensor12TempLimit.Text = NewText
-                        Sensor12TempLimit.Select(0, NewText.Length)
+                        Sensor12TempLimit.Text = CopyOldText
+                        Sensor12TempLimit.Select(0, CopyOldText.Length)
                 End Select
                 Exit Sub
             End If
@@ -279,7 +279,7 @@ Partial Public Class frmWizard
     End Sub
 
     Private Sub TAmbient_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TAmbient.LostFocus
-        Dim NewText As String
+        Dim CopyOldText As String
         Dim PassMin As Single
         Dim PassMax As Single
         Dim PassText As String
@@ -296,15 +296,15 @@ Partial Public Class frmWizard
             ' The accepted ambient stays in TAmbient.Text, where CalculateWeightings reads it.
             If CheckBoxData(PassText, PassMin, PassMax) = False Then
                 Fired = True
-                NewText = OldText
+                CopyOldText = OldText
                 MsgBox("New Temperature value is invalid." & vbCr & vbCr & "Expecting a temperature between " & PassMin & _
                     " and " & PassMax & " degrees C", MsgBoxStyle.Information Or MsgBoxStyle.SystemModal)
 
                 ' As with the sensor boxes, focus returns first and then the earlier text is
                 ' restored and selected.
                 TAmbient.Focus()
-                TAmbient.Text = NewText
-                TAmbient.Select(0, NewText.Length)
+                TAmbient.Text = CopyOldText
+                TAmbient.Select(0, CopyOldText.Length)
                 Exit Sub
             End If
         End If
