@@ -35,7 +35,7 @@ Partial Public Class frmWizard
         TEMPSTEADY = 0
         ' 720 s is twelve minutes, counted from here. The fill phase never tests it, so all 120
         ' fill samples run unless a temperature abort comes first.
-        TimeOut = Now.AddSeconds(720)
+        TimeOut = Now.AddSeconds(STABLE_TIMEOUT)
 
         If CPUOnly = True Then
             'Init CPU Temperature Database
@@ -52,7 +52,7 @@ Partial Public Class frmWizard
 
             ' 120 samples go into each queue before any slope or deviation is trusted, so steady
             ' state can never be reported sooner than that.
-            For Gap = 0 To 119
+            For Gap = 0 To STABLE_WINDOW_SIZE - 1
                 ' Polls every 100 ms and pumps Windows messages so the form stays responsive while
                 ' it waits. This loop only waits until FreshSample is True.
                 Do Until FreshSample = True
@@ -114,7 +114,7 @@ Partial Public Class frmWizard
 
                 ' Steady means a slope strictly between -0.01 and +0.01 and a deviation below 0.5;
                 ' for example, slope 0.005 with deviation 0.3 passes, and slope 0.02 fails.
-                If (TemperatureDB(CPUSensor).TemperatureSlope < +0.01F) And (TemperatureDB(CPUSensor).TemperatureSlope > -0.01F) And (TemperatureDB(CPUSensor).TemperatureStDev < 0.5F) Then CPUTempSteady = True
+                If (TemperatureDB(CPUSensor).TemperatureSlope < +TEMP_STABLE_SLOPE) And (TemperatureDB(CPUSensor).TemperatureSlope > -TEMP_STABLE_SLOPE) And (TemperatureDB(CPUSensor).TemperatureStDev < TEMP_STABLE_STDEV) Then CPUTempSteady = True
 
 
                 For FanCount = 1 To FCCount
@@ -122,7 +122,7 @@ Partial Public Class frmWizard
 
                     ' PWM uses the same slope window but the tighter PWM_STABLE_STDEV (0.1) for
                     ' its deviation.
-                    If (PWMDB(FanCount).PWMSlope < +0.01F) And (PWMDB(FanCount).PWMSlope > -0.01F) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
+                    If (PWMDB(FanCount).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
                 Next FanCount
 
                 If (CurrentPage = 11) Then
@@ -147,7 +147,7 @@ Partial Public Class frmWizard
             Next FanCount
 
             'Clear queues
-            For Gap = 0 To 119
+            For Gap = 0 To STABLE_WINDOW_SIZE - 1
                 Do Until FreshSample = True
                     My.Application.DoEvents()
                     System.Threading.Thread.Sleep(100)
@@ -202,7 +202,7 @@ Partial Public Class frmWizard
                     End If
 
                     If TemperatureDB(TempCount).Response = True Then
-                        If (TemperatureDB(TempCount).TemperatureSlope < +0.01F) And (TemperatureDB(TempCount).TemperatureSlope > -0.01F) And (TemperatureDB(TempCount).TemperatureStDev < 0.5F) Then TEMPSTEADY = TEMPSTEADY + 1
+                        If (TemperatureDB(TempCount).TemperatureSlope < +TEMP_STABLE_SLOPE) And (TemperatureDB(TempCount).TemperatureSlope > -TEMP_STABLE_SLOPE) And (TemperatureDB(TempCount).TemperatureStDev < TEMP_STABLE_STDEV) Then TEMPSTEADY = TEMPSTEADY + 1
                     Else
                         ' A sensor with no reading counts as passed, so the total can still reach
                         ' SensorCount.
@@ -214,7 +214,7 @@ Partial Public Class frmWizard
                 For FanCount = 1 To FCCount
                     ProcessPWMSample(FanCount)
 
-                    If (PWMDB(FanCount).PWMSlope < +0.01F) And (PWMDB(FanCount).PWMSlope > -0.01F) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
+                    If (PWMDB(FanCount).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
                 Next FanCount
 
                 ' With 6 sensors of which 1 gives no reading, 5 steady sensors plus 1 pass make 6,
