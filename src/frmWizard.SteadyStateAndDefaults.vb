@@ -77,7 +77,7 @@ Partial Public Class frmWizard
                     ' with Gap after InitTemperatureDB.
                     If TemperatureDB(CPUSensor).TemperatureSamples(Gap) > TemperatureDB(CPUSensor).TemperatureLimit Then
                         'Temperature abort
-                        Return (3)
+                        Return ReturnCodes.TEMPLIMIT_EXCEEDED
                     End If
                 End If
 
@@ -101,7 +101,7 @@ Partial Public Class frmWizard
                 If TempAbort = True Then
                     If TemperatureDB(CPUSensor).TemperatureSamples(TemperatureDB(CPUSensor).CurrentSample) > TemperatureDB(CPUSensor).TemperatureLimit Then
                         'Temperature abort
-                        Return (3)
+                        Return ReturnCodes.TEMPLIMIT_EXCEEDED
                     End If
                 End If
 
@@ -109,7 +109,7 @@ Partial Public Class frmWizard
                 ' is reported as 3 rather than 2.
                 If Now > TimeOut Then
                     'Timeout
-                    Return (2)
+                    Return ReturnCodes.TIMELIMIT_EXCEEDED
                 End If
 
                 ' Steady means a slope strictly between -0.01 and +0.01 and a deviation below 0.5;
@@ -132,7 +132,7 @@ Partial Public Class frmWizard
                 ' In CPU-only mode the other temperature sensors play no part in the result.
                 If (CPUTempSteady = True) And (PWMSTEADY = FCCount) Then
                     'Steady state detected
-                    Return (1)
+                    Return ReturnCodes.STEADYSTATE_ACHIEVED
                 End If
             Loop
         Else
@@ -161,7 +161,7 @@ Partial Public Class frmWizard
                     If TempAbort = True And TemperatureDB(TempCount).Response = True Then
                         If TemperatureDB(TempCount).TemperatureSamples(Gap) > TemperatureDB(TempCount).TemperatureLimit Then
                             'Temperature abort
-                            Return (3)
+                            Return ReturnCodes.TEMPLIMIT_EXCEEDED
                         End If
                     End If
                 Next TempCount
@@ -190,7 +190,7 @@ Partial Public Class frmWizard
                     If TempAbort = True And TemperatureDB(TempCount).Response = True Then
                         If TemperatureDB(TempCount).TemperatureSamples(TemperatureDB(TempCount).CurrentSample) > TemperatureDB(TempCount).TemperatureLimit Then
                             'Temperature abort
-                            Return (3)
+                            Return ReturnCodes.TEMPLIMIT_EXCEEDED
                         End If
                     End If
 
@@ -198,7 +198,7 @@ Partial Public Class frmWizard
                     ' test, and only for a sensor with Response = True.
                     If (Now > TimeOut) And (TemperatureDB(TempCount).Response = True) Then
                         'Timeout
-                        Return (2)
+                        Return ReturnCodes.TIMELIMIT_EXCEEDED
                     End If
 
                     If TemperatureDB(TempCount).Response = True Then
@@ -221,7 +221,7 @@ Partial Public Class frmWizard
                 ' which matches SensorCount.
                 If ((TEMPSTEADY + TEMPCHK_PASS) = SensorCount) And (PWMSTEADY = FCCount) Then
                     'Steady state detected
-                    Return (1)
+                    Return ReturnCodes.STEADYSTATE_ACHIEVED
                 End If
             Loop
         End If
