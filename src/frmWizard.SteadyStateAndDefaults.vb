@@ -299,7 +299,7 @@ Partial Public Class frmWizard
             TempLimit = GetTempLimit(0)
             ' An absent sensor stays checked and enabled, but its limit box shows NA and its plot
             ' channel (index n - 1) is hidden. Its TemperatureLimit is not assigned.
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(1).Response = False
                 Sensor1TempLimit.Text = "NA"
                 Sensor1TempLimit.Enabled = False
@@ -317,7 +317,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 2 Then
             TempLimit = GetTempLimit(1)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(2).Response = False
                 Sensor2TempLimit.Text = "NA"
                 Sensor2TempLimit.Enabled = False
@@ -335,7 +335,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 3 Then
             TempLimit = GetTempLimit(2)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(3).Response = False
                 Sensor3TempLimit.Text = "NA"
                 Sensor3TempLimit.Enabled = False
@@ -353,7 +353,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 4 Then
             TempLimit = GetTempLimit(3)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(4).Response = False
                 Sensor4TempLimit.Text = "NA"
                 Sensor4TempLimit.Enabled = False
@@ -371,7 +371,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 5 Then
             TempLimit = GetTempLimit(4)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(5).Response = False
                 Sensor5TempLimit.Text = "NA"
                 Sensor5TempLimit.Enabled = False
@@ -389,7 +389,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 6 Then
             TempLimit = GetTempLimit(5)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(6).Response = False
                 Sensor6TempLimit.Text = "NA"
                 Sensor6TempLimit.Enabled = False
@@ -407,7 +407,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 7 Then
             TempLimit = GetTempLimit(6)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(7).Response = False
                 Sensor7TempLimit.Text = "NA"
                 Sensor7TempLimit.Enabled = False
@@ -425,7 +425,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 8 Then
             TempLimit = GetTempLimit(7)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(8).Response = False
                 Sensor8TempLimit.Text = "NA"
                 Sensor8TempLimit.Enabled = False
@@ -443,7 +443,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 9 Then
             TempLimit = GetTempLimit(8)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(9).Response = False
                 Sensor9TempLimit.Text = "NA"
                 Sensor9TempLimit.Enabled = False
@@ -461,7 +461,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 10 Then
             TempLimit = GetTempLimit(9)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(10).Response = False
                 Sensor10TempLimit.Text = "NA"
                 Sensor10TempLimit.Enabled = False
@@ -479,7 +479,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 11 Then
             TempLimit = GetTempLimit(10)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(11).Response = False
                 Sensor11TempLimit.Text = "NA"
                 Sensor11TempLimit.Enabled = False
@@ -497,7 +497,7 @@ Partial Public Class frmWizard
 
         If SensorCount >= 12 Then
             TempLimit = GetTempLimit(11)
-            If TempLimit = -1000 Then
+            If TempLimit = READING_UNAVAILABLE Then
                 TemperatureDB(12).Response = False
                 Sensor12TempLimit.Text = "NA"
                 Sensor12TempLimit.Enabled = False
@@ -581,7 +581,7 @@ Partial Public Class frmWizard
             frmPlot.FanRPM.Channel(0).TitleText = CStr(Fan1Use.SelectedItem)
             ' A fan with no reading keeps its title, but its plot channel and legend entry are
             ' hidden.
-            If GetFanReading(0) = -1000 Then
+            If GetFanReading(0) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(0).Visible = False
                 frmPlot.FanRPM.Channel(0).VisibleInLegend = False
             End If
@@ -591,7 +591,7 @@ Partial Public Class frmWizard
             Fan2Enable.Checked = True
             Fan2Use.SelectedIndex = GetFanUsage(1)
             frmPlot.FanRPM.Channel(1).TitleText = CStr(Fan2Use.SelectedItem)
-            If GetFanReading(1) = -1000 Then
+            If GetFanReading(1) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(1).Visible = False
                 frmPlot.FanRPM.Channel(1).VisibleInLegend = False
             End If
@@ -601,7 +601,7 @@ Partial Public Class frmWizard
             Fan3Enable.Checked = True
             Fan3Use.SelectedIndex = GetFanUsage(2)
             frmPlot.FanRPM.Channel(2).TitleText = CStr(Fan3Use.SelectedItem)
-            If GetFanReading(2) = -1000 Then
+            If GetFanReading(2) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(2).Visible = False
                 frmPlot.FanRPM.Channel(2).VisibleInLegend = False
             End If
@@ -611,7 +611,7 @@ Partial Public Class frmWizard
             Fan4Enable.Checked = True
             Fan4Use.SelectedIndex = GetFanUsage(3)
             frmPlot.FanRPM.Channel(3).TitleText = CStr(Fan4Use.SelectedItem)
-            If GetFanReading(3) = -1000 Then
+            If GetFanReading(3) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(3).Visible = False
                 frmPlot.FanRPM.Channel(3).VisibleInLegend = False
             End If
@@ -621,7 +621,7 @@ Partial Public Class frmWizard
             Fan5Enable.Checked = True
             Fan5Use.SelectedIndex = GetFanUsage(4)
             frmPlot.FanRPM.Channel(4).TitleText = CStr(Fan5Use.SelectedItem)
-            If GetFanReading(4) = -1000 Then
+            If GetFanReading(4) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(4).Visible = False
                 frmPlot.FanRPM.Channel(4).VisibleInLegend = False
             End If
@@ -631,7 +631,7 @@ Partial Public Class frmWizard
             Fan6Enable.Checked = True
             Fan6Use.SelectedIndex = GetFanUsage(5)
             frmPlot.FanRPM.Channel(5).TitleText = CStr(Fan6Use.SelectedItem)
-            If GetFanReading(5) = -1000 Then
+            If GetFanReading(5) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(5).Visible = False
                 frmPlot.FanRPM.Channel(5).VisibleInLegend = False
             End If
@@ -641,7 +641,7 @@ Partial Public Class frmWizard
             Fan7Enable.Checked = True
             Fan7Use.SelectedIndex = GetFanUsage(6)
             frmPlot.FanRPM.Channel(6).TitleText = CStr(Fan7Use.SelectedItem)
-            If GetFanReading(6) = -1000 Then
+            If GetFanReading(6) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(6).Visible = False
                 frmPlot.FanRPM.Channel(6).VisibleInLegend = False
             End If
@@ -651,7 +651,7 @@ Partial Public Class frmWizard
             Fan8Enable.Checked = True
             Fan8Use.SelectedIndex = GetFanUsage(7)
             frmPlot.FanRPM.Channel(7).TitleText = CStr(Fan8Use.SelectedItem)
-            If GetFanReading(7) = -1000 Then
+            If GetFanReading(7) = READING_UNAVAILABLE Then
                 frmPlot.FanRPM.Channel(7).Visible = False
                 frmPlot.FanRPM.Channel(7).VisibleInLegend = False
             End If
