@@ -18,7 +18,7 @@ Partial Public Class frmWizard
     Private Function WaitForSteadyState(ByVal CPUOnly As Boolean, ByVal TempAbort As Boolean) As Integer
         Dim TimeOut As Date
         Dim Gap As Integer
-        Dim FanCount As Integer
+        Dim FC As Integer
         Dim PWMSTEADY As Integer
         Dim CPUTempSteady As Boolean
         Dim TEMPSTEADY As Integer
@@ -41,9 +41,9 @@ Partial Public Class frmWizard
             'Init CPU Temperature Database
             InitTemperatureDB(CPUSensor)
 
-            For FanCount = 1 To FCCount
-                InitPWMDB(FanCount)
-            Next FanCount
+            For FC = 1 To FCCount
+                InitPWMDB(FC)
+            Next FC
 
             If (CurrentPage = 11) Then
                 InitRPMDB()
@@ -63,9 +63,9 @@ Partial Public Class frmWizard
                 'Process CPU temperature
                 ProcessTemperatureSample(CPUSensor)
 
-                For FanCount = 1 To FCCount
-                    ProcessPWMSample(FanCount)
-                Next FanCount
+                For FC = 1 To FCCount
+                    ProcessPWMSample(FC)
+                Next FC
 
                 If (CurrentPage = 11) Then
                     ProcessTemperatureSample(DtsAmbTempSensor + 1)
@@ -117,13 +117,13 @@ Partial Public Class frmWizard
                 If (TemperatureDB(CPUSensor).TemperatureSlope < +TEMP_STABLE_SLOPE) And (TemperatureDB(CPUSensor).TemperatureSlope > -TEMP_STABLE_SLOPE) And (TemperatureDB(CPUSensor).TemperatureStDev < TEMP_STABLE_STDEV) Then CPUTempSteady = True
 
 
-                For FanCount = 1 To FCCount
-                    ProcessPWMSample(FanCount)
+                For FC = 1 To FCCount
+                    ProcessPWMSample(FC)
 
                     ' PWM uses the same slope window but the tighter PWM_STABLE_STDEV (0.1) for
                     ' its deviation.
-                    If (PWMDB(FanCount).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
-                Next FanCount
+                    If (PWMDB(FC).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FC).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FC).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
+                Next FC
 
                 If (CurrentPage = 11) Then
                     ProcessRPMSample()
@@ -142,9 +142,9 @@ Partial Public Class frmWizard
             Next TempCount
 
             'Init PWM Databases
-            For FanCount = 1 To FCCount
-                InitPWMDB(FanCount)
-            Next FanCount
+            For FC = 1 To FCCount
+                InitPWMDB(FC)
+            Next FC
 
             'Clear queues
             For Gap = 0 To STABLE_WINDOW_SIZE - 1
@@ -167,9 +167,9 @@ Partial Public Class frmWizard
                 Next TempCount
 
                 'Process PWMs
-                For FanCount = 1 To FCCount
-                    ProcessPWMSample(FanCount)
-                Next FanCount
+                For FC = 1 To FCCount
+                    ProcessPWMSample(FC)
+                Next FC
             Next Gap
 
             'Wait for steady state
@@ -211,11 +211,11 @@ Partial Public Class frmWizard
                 Next TempCount
 
                 'Process PWMs
-                For FanCount = 1 To FCCount
-                    ProcessPWMSample(FanCount)
+                For FC = 1 To FCCount
+                    ProcessPWMSample(FC)
 
-                    If (PWMDB(FanCount).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FanCount).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
-                Next FanCount
+                    If (PWMDB(FC).PWMSlope < +PWM_STABLE_SLOPE) And (PWMDB(FC).PWMSlope > -PWM_STABLE_SLOPE) And (PWMDB(FC).PWMStDev < PWM_STABLE_STDEV) Then PWMSTEADY = PWMSTEADY + 1
+                Next FC
 
                 ' With 6 sensors of which 1 gives no reading, 5 steady sensors plus 1 pass make 6,
                 ' which matches SensorCount.
@@ -232,30 +232,30 @@ Partial Public Class frmWizard
     ''' whose old text differs.
     ''' </summary>
     Private Sub SkipWeighting()
-        Dim FanCount As Integer
+        Dim FC As Integer
         Dim TempCount As Integer
         Dim PercentWeight As Single
 
         ' When CalculateFlag is True the grid is left exactly as it is.
         If CalculateFlag = False Then
-            For FanCount = 1 To FCCount
+            For FC = 1 To FCCount
                 For TempCount = 1 To SensorCount
 
                     ' CInt rounds halves to even, so 12.5 becomes 12 and 13.5 becomes 14; the
                     ' Single then always holds a whole number.
-                    PercentWeight = CInt(GetPWMWeighting(FanCount - 1, TempCount - 1))
+                    PercentWeight = CInt(GetPWMWeighting(FC - 1, TempCount - 1))
 
                     ' This comparison runs before the cell is overwritten. The colour is also set
                     ' for sensors with no reading, whose text is kept.
-                    If CStr(PercentWeight) + " %" <> Grid(TempCount, FanCount).Text Then Grid(TempCount, FanCount).ForeColor = System.Drawing.Color.Blue
+                    If CStr(PercentWeight) + " %" <> Grid(TempCount, FC).Text Then Grid(TempCount, FC).ForeColor = System.Drawing.Color.Blue
 
                     ' Only responding sensors get the DLL value written into their cell.
                     If TemperatureDB(TempCount).Response = True Then
-                        Grid(TempCount, FanCount).Text = CStr(PercentWeight) + " %"
+                        Grid(TempCount, FC).Text = CStr(PercentWeight) + " %"
                     End If
 
                 Next TempCount
-            Next FanCount
+            Next FC
         End If
     End Sub
 
