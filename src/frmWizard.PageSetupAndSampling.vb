@@ -267,7 +267,7 @@ Partial Public Class frmWizard
 
     Private Sub FadeTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles FadeTimer.Tick
 
-        TimerCount = TimerCount + DSCALE
+        TimerCount = TimerCount + 10
 
     End Sub
 
