@@ -288,15 +288,15 @@ Partial Public Class frmWizard
         For j = 1 To SensorCount
             ' The reading arrays are 1-based while iPlot channels are 0-based. Readings of -1000
             ' are not plotted.
-            If Sensors(j) <> -1000 Then frmPlot.Temperature.Channel(j - 1).AddXY(PointCounter, Sensors(j))
+            If Sensors(j) <> READING_UNAVAILABLE Then frmPlot.Temperature.Channel(j - 1).AddXY(PointCounter, Sensors(j))
         Next
 
         For j = 1 To FCCount
-            If FCs(j) <> -1000 Then frmPlot.FanPWM.Channel(j - 1).AddXY(PointCounter, FCs(j))
+            If FCs(j) <> READING_UNAVAILABLE Then frmPlot.FanPWM.Channel(j - 1).AddXY(PointCounter, FCs(j))
         Next
 
         For j = 1 To FanCount
-            If Fans(j) <> -1000 Then frmPlot.FanRPM.Channel(j - 1).AddXY(PointCounter, Fans(j))
+            If Fans(j) <> READING_UNAVAILABLE Then frmPlot.FanRPM.Channel(j - 1).AddXY(PointCounter, Fans(j))
         Next
 
         'Update DTS Target plot if runing DTS section
