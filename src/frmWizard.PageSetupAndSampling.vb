@@ -550,8 +550,7 @@ Partial Public Class frmWizard
 
         ReDim TemperatureDB(Index).TemperatureSamples(STABLE_WINDOW_SIZE - 1)
 
-        ' This loop clears slots 0 to 119, so STABLE_WINDOW_SIZE must be at least 120.
-        For j = 0 To 119 Step 1
+        For j = 0 To STABLE_WINDOW_SIZE - 1 Step 1
             TemperatureDB(Index).TemperatureSamples(j) = 0
         Next
 
@@ -567,8 +566,7 @@ Partial Public Class frmWizard
 
         ReDim PWMDB(Index).PWMSamples(STABLE_WINDOW_SIZE - 1)
 
-        ' Same 120-slot requirement as InitTemperatureDB.
-        For j = 0 To 119 Step 1
+        For j = 0 To STABLE_WINDOW_SIZE - 1 Step 1
             PWMDB(Index).PWMSamples(j) = 0
         Next
 
@@ -583,8 +581,7 @@ Partial Public Class frmWizard
 
         ReDim RPMDB.RPMSamples(STABLE_WINDOW_SIZE - 1)
 
-        ' Same 120-slot requirement as InitTemperatureDB.
-        For j = 0 To 119 Step 1
+        For j = 0 To STABLE_WINDOW_SIZE - 1 Step 1
             RPMDB.RPMSamples(j) = 0
         Next
 
