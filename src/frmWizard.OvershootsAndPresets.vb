@@ -392,35 +392,35 @@ Partial Public Class frmWizard
     Private Function FindCorrectTempIndex(ByVal Description As String) As Integer
         Select Case Description
             Case "Other/Unknown"
-                Return 0
+                Return TempUsage.QST_OTHER_UNKNOWN
             Case "VR"
-                Return 5
+                Return TempUsage.QST_VR_TEMP
             Case "Memory"
-                Return 6
+                Return TempUsage.QST_MEM_TEMP
             Case "Motherboard"
-                Return 7
+                Return TempUsage.QST_MOBO_AMBIENT_TEMP
             Case "Ambient"
-                Return 8
+                Return TempUsage.QST_SYS_AMBIENT_TEMP
             Case "CPU Inlet"
-                Return 9
+                Return TempUsage.QST_CPU_INLET_TEMP
             Case "System Inlet"
-                Return 10
+                Return TempUsage.QST_SYS_INLET_TEMP
             Case "System Outlet"
-                Return 11
+                Return TempUsage.QST_SYS_OUTLET_TEMP
             Case "PSU Internal"
-                Return 12
+                Return TempUsage.QST_PSU_TEMP
             Case "PSU Inlet"
-                Return 13
+                Return TempUsage.QST_PSU_INLET_TEMP
             Case "PSU Outlet"
-                Return 14
+                Return TempUsage.QST_PSU_OUTLET_TEMP
             Case "Hard Drive"
-                Return 15
+                Return TempUsage.QST_HARD_DRIVE_TEMP
             Case "GPU"
-                Return 16
+                Return TempUsage.QST_GPU_TEMP
             Case "IOH"
-                Return 17
+                Return TempUsage.QST_IOH_TEMP
             Case "PCH"
-                Return 18
+                Return TempUsage.QST_PCH_TEMP
         End Select
     End Function
 

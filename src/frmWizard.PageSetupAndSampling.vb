@@ -345,26 +345,26 @@ Partial Public Class frmWizard
         ' this series of if allows the same printout for both core and Die CPU temps.
         ' that is done because having both core and die temps causes the fan speed calculation to treat it as two temp readings
         ' when really there is only one CPU monitor.  It should be either a die reading or core reading, not both.
-        If SensorType = 0 Then SensorName = "Other/Unknown"
+        If SensorType = TempUsage.QST_OTHER_UNKNOWN Then SensorName = "Other/Unknown"
         ' For both CPU types, CPUSensor keeps the sensor from whichever call set it last.
-        If SensorType = 1 Then SensorName = "CPU Core" : CPUSensor = Sensor
-        If SensorType = 2 Then SensorName = "CPU Diode" : CPUSensor = Sensor
-        If SensorType = 9 Then SensorName = "CPU Inlet"
-        If SensorType = 16 Then SensorName = "GPU"
-        If SensorType = 15 Then SensorName = "Hard Drive"
-        If SensorType = 3 Then SensorName = "ICH"
-        If SensorType = 4 Then SensorName = "MCH"
-        If SensorType = 6 Then SensorName = "Memory"
-        If SensorType = 7 Then SensorName = "Motherboard"
-        If SensorType = 13 Then SensorName = "PSU Inlet"
-        If SensorType = 14 Then SensorName = "PSU Outlet"
-        If SensorType = 12 Then SensorName = "PSU Internal"
-        If SensorType = 8 Then SensorName = "Ambient"
-        If SensorType = 10 Then SensorName = "System Inlet"
-        If SensorType = 11 Then SensorName = "System Outlet"
-        If SensorType = 5 Then SensorName = "VR"
-        If SensorType = 17 Then SensorName = "IOH"
-        If SensorType = 18 Then SensorName = "PCH"
+        If SensorType = TempUsage.QST_CPU_CORE_TEMP Then SensorName = "CPU Core" : CPUSensor = Sensor
+        If SensorType = TempUsage.QST_CPU_DIE_TEMP Then SensorName = "CPU Diode" : CPUSensor = Sensor
+        If SensorType = TempUsage.QST_CPU_INLET_TEMP Then SensorName = "CPU Inlet"
+        If SensorType = TempUsage.QST_GPU_TEMP Then SensorName = "GPU"
+        If SensorType = TempUsage.QST_HARD_DRIVE_TEMP Then SensorName = "Hard Drive"
+        If SensorType = TempUsage.QST_ICH_TEMP Then SensorName = "ICH"
+        If SensorType = TempUsage.QST_MCH_TEMP Then SensorName = "MCH"
+        If SensorType = TempUsage.QST_MEM_TEMP Then SensorName = "Memory"
+        If SensorType = TempUsage.QST_MOBO_AMBIENT_TEMP Then SensorName = "Motherboard"
+        If SensorType = TempUsage.QST_PSU_INLET_TEMP Then SensorName = "PSU Inlet"
+        If SensorType = TempUsage.QST_PSU_OUTLET_TEMP Then SensorName = "PSU Outlet"
+        If SensorType = TempUsage.QST_PSU_TEMP Then SensorName = "PSU Internal"
+        If SensorType = TempUsage.QST_SYS_AMBIENT_TEMP Then SensorName = "Ambient"
+        If SensorType = TempUsage.QST_SYS_INLET_TEMP Then SensorName = "System Inlet"
+        If SensorType = TempUsage.QST_SYS_OUTLET_TEMP Then SensorName = "System Outlet"
+        If SensorType = TempUsage.QST_VR_TEMP Then SensorName = "VR"
+        If SensorType = TempUsage.QST_IOH_TEMP Then SensorName = "IOH"
+        If SensorType = TempUsage.QST_PCH_TEMP Then SensorName = "PCH"
 
         Select Case Sensor
             Case 1
