@@ -54,12 +54,11 @@ Partial Public Class frmWizard
     ''' </summary>
     Private Sub ProcessRPMSample()
         Dim FanRPMs As Array = ReadFanRPM()
-        Dim CurrentRPM, NewSample As Single
+        Dim NewSample As Single
         Dim NewIndex As Integer
         Dim SumSqDev As Single
         Dim OldestIndex As Integer
-        CurrentRPM = FanRPMs(DtsAssocFan)
-        NewSample = CurrentRPM
+        NewSample = FanRPMs(DtsAssocFan)
         NewIndex = (RPMDB.CurrentSample + 1) Mod STABLE_WINDOW_SIZE
         OldestIndex = (NewIndex + 1) Mod STABLE_WINDOW_SIZE
         RPMDB.CurrentSample = NewIndex
