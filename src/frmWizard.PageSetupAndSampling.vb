@@ -180,14 +180,14 @@ Partial Public Class frmWizard
 
         'Set the location for the tuning meter on the page
         VCenterX = 220
-        DSideX = 93
-        RSideY = 175
+        RSideY = 93
+        DSideX = 175
         FCenterY = 255
 
         ' Upward arrowhead with its tip at (220, 73) and a 10-pixel base at y = 93.
-        Dim PTop As New Point(VCenterX, DSideX - 20)
-        Dim PBL As New Point(VCenterX - 5, DSideX)
-        Dim PBR As New Point(VCenterX + 5, DSideX)
+        Dim PTop As New Point(VCenterX, RSideY - 20)
+        Dim PBL As New Point(VCenterX - 5, RSideY)
+        Dim PBR As New Point(VCenterX + 5, RSideY)
         Dim PointArray() As Point = {PTop, PBL, PBR}
 
         'Draw the top half of the tuning line
@@ -196,11 +196,11 @@ Partial Public Class frmWizard
 
 
         'Draw the bottom half of the tuning line
-        Dim PRT As New Point(RSideY + 20, FCenterY)
+        Dim PRT As New Point(DSideX + 20, FCenterY)
         ' With PRT this forms a right-pointing arrowhead: tip at (195, 255), base at x = 175 from
         ' y 250 to 260.
-        Dim PLT As New Point(RSideY, FCenterY - 5)
-        Dim PLB As New Point(RSideY, FCenterY + 5)
+        Dim PLT As New Point(DSideX, FCenterY - 5)
+        Dim PLB As New Point(DSideX, FCenterY + 5)
         Dim PointArray1() As Point = {PRT, PLT, PLB}
         e.Graphics.DrawPolygon(Pens.Black, PointArray1)
         e.Graphics.FillPolygon(Brushes.Black, PointArray1)
@@ -227,15 +227,15 @@ Partial Public Class frmWizard
 
         'Set the location for the tuning meter on the page
         VCenterX = 200
-        DSideX = 93
-        RSideY = 170
+        RSideY = 93
+        DSideX = 170
         FCenterY = 255
 
         ' Same meter as VPaint moved left: the up arrow's tip is at (200, 73) and the right
         ' arrow's base is at x = 170.
-        Dim PTop As New Point(VCenterX, DSideX - 20)
-        Dim PBL As New Point(VCenterX - 5, DSideX)
-        Dim PBR As New Point(VCenterX + 5, DSideX)
+        Dim PTop As New Point(VCenterX, RSideY - 20)
+        Dim PBL As New Point(VCenterX - 5, RSideY)
+        Dim PBR As New Point(VCenterX + 5, RSideY)
         Dim PointArray() As Point = {PTop, PBL, PBR}
 
         'Draw the top half of the tuning line
@@ -244,9 +244,9 @@ Partial Public Class frmWizard
 
 
         'Draw the bottom half of the tuning line
-        Dim PRT As New Point(RSideY + 20, FCenterY)
-        Dim PLT As New Point(RSideY, FCenterY - 5)
-        Dim PLB As New Point(RSideY, FCenterY + 5)
+        Dim PRT As New Point(DSideX + 20, FCenterY)
+        Dim PLT As New Point(DSideX, FCenterY - 5)
+        Dim PLB As New Point(DSideX, FCenterY + 5)
         Dim PointArray1() As Point = {PRT, PLT, PLB}
         e.Graphics.DrawPolygon(Pens.Black, PointArray1)
         e.Graphics.FillPolygon(Brushes.Black, PointArray1)
