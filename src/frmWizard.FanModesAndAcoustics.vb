@@ -520,19 +520,19 @@ Partial Public Class frmWizard
     ' checked button counts.
     If Gain11.Checked = True Then
       PValue.Text = 2
-      IValue.Text = DSCALE
+      IValue.Text = 10
       DValue.Text = 267
     ElseIf Gain12.Checked = True Then
       PValue.Text = 2
-      IValue.Text = DSCALE
+      IValue.Text = 10
       DValue.Text = 400
     ElseIf Gain13.Checked = True Then
       PValue.Text = 2
-      IValue.Text = DSCALE
+      IValue.Text = 10
       DValue.Text = 600
     ElseIf Gain14.Checked = True Then
       PValue.Text = 2
-      IValue.Text = DSCALE
+      IValue.Text = 10
       DValue.Text = 800
     ElseIf Gain21.Checked = True Then
       PValue.Text = 1.5

@@ -16,19 +16,19 @@ DTSGain44.CheckedChanged
         Dim flag As Boolean
         If (DTSGain11.Checked) Then
             PrpmValue.Text = 2
-            IrpmValue.Text = DSCALE
+            IrpmValue.Text = 10
             DrpmValue.Text = 267
         ElseIf (DTSGain12.Checked) Then
             PrpmValue.Text = 2
-            IrpmValue.Text = DSCALE
+            IrpmValue.Text = 10
             DrpmValue.Text = 400
         ElseIf (DTSGain13.Checked) Then
             PrpmValue.Text = 2
-            IrpmValue.Text = DSCALE
+            IrpmValue.Text = 10
             DrpmValue.Text = 600
         ElseIf (DTSGain14.Checked) Then
             PrpmValue.Text = 2
-            IrpmValue.Text = DSCALE
+            IrpmValue.Text = 10
             DrpmValue.Text = 800
         ElseIf (DTSGain21.Checked) Then
             PrpmValue.Text = 1.5
