@@ -143,7 +143,7 @@ DTSGain44.CheckedChanged
             CurrentDtsBox = 3
             OldText = DrpmValue.Text
         End If
-        flag = (CheckBoxData(PrpmValue.Text, KPMIN, 3) And CheckBoxData(IrpmValue.Text, KIMIN, KIMAX) And CheckBoxData(DrpmValue.Text, KDMIN, KDMAX))
+        flag = (CheckBoxData(PrpmValue.Text, KPMIN, KPMAX) And CheckBoxData(IrpmValue.Text, KIMIN, KIMAX) And CheckBoxData(DrpmValue.Text, KDMIN, KDMAX))
         If (flag = True) Then
             If (OKToWrite = True) Then
                 Call SetDtsRpmKp(CSng(PrpmValue.Text))
@@ -190,7 +190,7 @@ DTSGain44.CheckedChanged
             End If
             Select Case CurrentDtsBox
                 Case 1
-                    If (CheckBoxData(s, KPMIN, 3) = True) Then
+                    If (CheckBoxData(s, KPMIN, KPMAX) = True) Then
                         Call SetDtsRpmKp(CSng(s))
                     Else
                         Fired = True
