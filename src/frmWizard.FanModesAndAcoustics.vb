@@ -585,7 +585,7 @@ Partial Public Class frmWizard
     End If
 
     ' The sliders take scaled integers: P 0.67 becomes 67 and D 88.9 becomes 889.
-    Call AnimateSliders(PValue.Text * 100, IValue.Text * 100, DValue.Text * 10)
+    Call AnimateSliders(PValue.Text * PSCALE, IValue.Text * ISCALE, DValue.Text * DSCALE)
 
     If OKToWrite = True Then
       Dim Worked As Boolean

@@ -79,7 +79,7 @@ DTSGain44.CheckedChanged
             IrpmValue.Text = 3.33
             DrpmValue.Text = 267
         End If
-        AnimateDTSSliders(CDbl(PrpmValue.Text) * 100.0#, CDbl(IrpmValue.Text) * 100.0#, CDbl(DrpmValue.Text) * 10.0#)
+        AnimateDTSSliders(CDbl(PrpmValue.Text) * PSCALE, CDbl(IrpmValue.Text) * ISCALE, CDbl(DrpmValue.Text) * DSCALE)
         If (OKToWrite = True) Then
             ' The results in flag are never read, so a failed write leaves the boxes showing the
             ' preset anyway.
@@ -97,9 +97,9 @@ DTSGain44.CheckedChanged
         DValue.Text = CInt(Derivative.Value / 10.0#)
         ' Writing the rounded text back snaps each slider onto a step it can show. A re-entry then
         ' finds the value already snapped and changes nothing.
-        Proportional.Value = (CDbl(PValue.Text) * 100.0#)
-        Integral.Value = (CDbl(IValue.Text) * 100.0#)
-        Derivative.Value = (CDbl(DValue.Text) * 10.0#)
+        Proportional.Value = (CDbl(PValue.Text) * PSCALE)
+        Integral.Value = (CDbl(IValue.Text) * ISCALE)
+        Derivative.Value = (CDbl(DValue.Text) * DSCALE)
         CheckGainPreset()
         If (OKToWrite = True) Then
             ' The temperature gain setters take CPUSensor less one, not CPUSensor itself.
@@ -113,9 +113,9 @@ DTSGain44.CheckedChanged
         PrpmValue.Text = CInt(100 * ProportionalRPM.Value / 100.0#) / 100.0#
         IrpmValue.Text = CInt(100 * IntegralRPM.Value / 100.0#) / 100.0#
         DrpmValue.Text = CInt(DerivativeRPM.Value / 10.0#)
-        ProportionalRPM.Value = (CDbl(PrpmValue.Text) * 100.0#)
-        IntegralRPM.Value = (CDbl(IrpmValue.Text) * 100.0#)
-        DerivativeRPM.Value = (CDbl(DrpmValue.Text) * 10.0#)
+        ProportionalRPM.Value = (CDbl(PrpmValue.Text) * PSCALE)
+        IntegralRPM.Value = (CDbl(IrpmValue.Text) * ISCALE)
+        DerivativeRPM.Value = (CDbl(DrpmValue.Text) * DSCALE)
         CheckDTSGainPreset()
         If (OKToWrite = True) Then
             Call SetDtsRpmKp(CSng(PrpmValue.Text))
@@ -150,7 +150,7 @@ DTSGain44.CheckedChanged
                 Call SetDtsRpmKi(CSng(IrpmValue.Text))
                 Call SetDtsRpmKd(CSng(DrpmValue.Text))
             End If
-            Call AnimateDTSSliders(CDbl(PrpmValue.Text) * 100.0#, CDbl(IrpmValue.Text) * 100.0#, CDbl(DrpmValue.Text) * 10.0#)
+            Call AnimateDTSSliders(CDbl(PrpmValue.Text) * PSCALE, CDbl(IrpmValue.Text) * ISCALE, CDbl(DrpmValue.Text) * DSCALE)
             CheckDTSGainPreset()
         End If
     End Sub
