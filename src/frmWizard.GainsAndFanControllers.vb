@@ -161,12 +161,10 @@ DTSGain44.CheckedChanged
     ''' failed check puts back OldText and returns focus to that box.
     ''' </summary>
     Private Sub DTSGain_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PrpmValue.LostFocus, IrpmValue.LostFocus, DrpmValue.LostFocus
-        Dim flag As Boolean = False
         ' Fired stops re-entry. The message box and the Focus call move focus, which raises
         ' LostFocus again. That nested call skips the check, and the reset at the end clears Fired
         ' for the next edit.
         If (Fired = False) Then
-            Dim num As Integer
             Dim str As String
             Dim s As String = "0"
             If (CurrentDtsBox = 1) AndAlso IsNumeric(PrpmValue.Text) Then
@@ -194,7 +192,6 @@ DTSGain44.CheckedChanged
                         Call SetDtsRpmKp(CSng(s))
                     Else
                         Fired = True
-                        num = CurrentDtsBox
                         str = OldText
                         MsgBox("New DTS PID parameter value is invalid.")
                         PrpmValue.Text = str
@@ -208,7 +205,6 @@ DTSGain44.CheckedChanged
                         Call SetDtsRpmKi(CSng(s))
                     Else
                         Fired = True
-                        num = CurrentDtsBox
                         str = OldText
                         MsgBox("New DTS PID parameter value is invalid.")
                         IrpmValue.Text = str
@@ -221,7 +217,6 @@ DTSGain44.CheckedChanged
                         Call SetDtsRpmKd(CSng(s))
                     Else
                         Fired = True
-                        num = CurrentDtsBox
                         str = OldText
                         MsgBox("New DTS PID parameter value is invalid.")
                         DrpmValue.Text = str
