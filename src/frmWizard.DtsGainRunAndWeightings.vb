@@ -6,11 +6,11 @@ Imports PTask
 Imports System.Threading
 Partial Public Class frmWizard
     Inherits System.Windows.Forms.Form
-#Region "VARIABLES (PARTIAL)"
+#Region "VARIABLES"
 
 #End Region
 
-#Region "FUNCTIONS/SUBS -- PART 20"
+#Region "FUNCTIONS/SUBS"
 
 
     ''' <summary>
