@@ -1026,10 +1026,10 @@ Partial Public Class frmWizard
         Dim MaxTcSlope As Single = 3.0
 
         Dim MinTcOffset As Single = 0.0
-        Dim MaxTcOffset As Single = PWM_STABLE_STDEV
+        Dim MaxTcOffset As Single = 0.1
 
         Dim MinMaxAmbTemp As Single = 20.0
-        Dim MaxMaxAmbTemp As Single = KDMIN
+        Dim MaxMaxAmbTemp As Single = 50.0
 
         Dim MinCorrSlope As Single = -10.0
         Dim MaxCorrSlope As Single = 10.0
