@@ -114,12 +114,12 @@ Partial Public Class frmWizard
         ' A result of 4 means steady state failed, and 3 means a temperature limit was exceeded.
         ' Any other result, or choosing Ignore, carries on.
         TempState = WaitForSteadyState(True, False)
-        If TempState = 4 Then
+        If TempState = ReturnCodes.OPERATION_FAILED Then
             MsgBox("Steady-state operation failed. Please re-try test.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
             AbortGainTest()
             Exit Sub
         End If
-        If TempState = 3 Then
+        If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
             LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                      "    Abort the wizard?" & vbCrLf & _
                                      "    Retry the test from the beginning?" & vbCrLf & _
@@ -142,12 +142,12 @@ Partial Public Class frmWizard
 
         If StartMaxPower(PowerLimit) Then
             TempState = WaitForSteadyState(True, False)
-            If TempState = 4 Then
+            If TempState = ReturnCodes.OPERATION_FAILED Then
                 MsgBox("Steady-state operation failed. Please re-try test.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
                 AbortGainTest()
                 Exit Sub
             End If
-            If TempState = 3 Then
+            If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
                 LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
@@ -184,12 +184,12 @@ Partial Public Class frmWizard
 
         If StartMaxPower(PowerBracket) Then
             TempState = WaitForSteadyState(True, False)
-            If TempState = 4 Then
+            If TempState = ReturnCodes.OPERATION_FAILED Then
                 MsgBox("Steady-state operation failed. Please re-try test.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
                 AbortGainTest()
                 Exit Sub
             End If
-            If TempState = 3 Then
+            If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
                 LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
@@ -222,12 +222,12 @@ Partial Public Class frmWizard
         ' from this step, starting at CursorPosition3.
         If StartMaxPower(PowerLimit) Then
             TempState = WaitForSteadyState(True, False)
-            If TempState = 4 Then
+            If TempState = ReturnCodes.OPERATION_FAILED Then
                 MsgBox("Steady-state operation failed. Please re-try test.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
                 AbortGainTest()
                 Exit Sub
             End If
-            If TempState = 3 Then
+            If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
                 LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
