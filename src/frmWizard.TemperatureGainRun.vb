@@ -16,7 +16,7 @@ Partial Public Class frmWizard
         Dim PowerBracketOsc(), PowerLimitOsc() As Single
         Dim ResultCode As Object
         Dim TempState As Integer
-        Dim LoggingError As Integer
+        Dim UserResponse As Integer
 
         ' These are sized 0 to FCCount, but the results of FindPWMOvershoot later replace them.
         ReDim PowerBracketOsc(FCCount)
@@ -60,13 +60,13 @@ Partial Public Class frmWizard
             ' If the user chooses Ignore, the test runs without logging. EndLogging is still
             ' called at the end while the box stays checked.
             If Not BeginLogging(LogFile.Text, True, 1000) Then
-                LoggingError = MsgBox("Unable to start data logging. Would you like to:" & vbCrLf & vbCrLf & _
+                UserResponse = MsgBox("Unable to start data logging. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
                                          "    Ignore the logging problem?", _
                                          MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-                If LoggingError = vbAbort Then KillMe()
-                If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+                If UserResponse = vbAbort Then KillMe()
+                If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
             End If
         End If
 
@@ -120,13 +120,13 @@ Partial Public Class frmWizard
             Exit Sub
         End If
         If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
-            LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
+            UserResponse = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                      "    Abort the wizard?" & vbCrLf & _
                                      "    Retry the test from the beginning?" & vbCrLf & _
                                      "    Ignore the temperature violation?", _
                                      MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-            If LoggingError = vbAbort Then KillMe()
-            If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+            If UserResponse = vbAbort Then KillMe()
+            If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
         End If
 
         ProgressBar2.Value = 25
@@ -148,13 +148,13 @@ Partial Public Class frmWizard
                 Exit Sub
             End If
             If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
-                LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
+                UserResponse = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
                                          "    Ignore the temperature violation?", _
                                          MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-                If LoggingError = vbAbort Then KillMe()
-                If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+                If UserResponse = vbAbort Then KillMe()
+                If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
             End If
         Else
             MsgBox("Could not start MaxPower.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
@@ -190,13 +190,13 @@ Partial Public Class frmWizard
                 Exit Sub
             End If
             If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
-                LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
+                UserResponse = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
                                          "    Ignore the temperature violation?", _
                                          MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-                If LoggingError = vbAbort Then KillMe()
-                If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+                If UserResponse = vbAbort Then KillMe()
+                If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
             End If
         Else
             MsgBox("Could not start MaxPower.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
@@ -228,13 +228,13 @@ Partial Public Class frmWizard
                 Exit Sub
             End If
             If TempState = ReturnCodes.TEMPLIMIT_EXCEEDED Then
-                LoggingError = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
+                UserResponse = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
                                          "    Ignore the temperature violation?", _
                                          MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-                If LoggingError = vbAbort Then KillMe()
-                If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+                If UserResponse = vbAbort Then KillMe()
+                If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
             End If
         Else
             MsgBox("Could not start MaxPower.", MsgBoxStyle.Exclamation + MsgBoxStyle.SystemModal)
@@ -250,13 +250,13 @@ Partial Public Class frmWizard
         'End logging
         If LogYN.Checked Then
             If Not EndLogging() Then
-                LoggingError = MsgBox("Unable to stop data logging. Would you like to:" & vbCrLf & vbCrLf & _
+                UserResponse = MsgBox("Unable to stop data logging. Would you like to:" & vbCrLf & vbCrLf & _
                                          "    Abort the wizard?" & vbCrLf & _
                                          "    Retry the test from the beginning?" & vbCrLf & _
                                          "    Ignore the logging problem?", _
                                          MsgBoxStyle.Question + MsgBoxStyle.AbortRetryIgnore + MsgBoxStyle.SystemModal + MsgBoxStyle.Critical, "Warning")
-                If LoggingError = vbAbort Then KillMe()
-                If LoggingError = vbRetry Then AbortGainTest() : Exit Sub
+                If UserResponse = vbAbort Then KillMe()
+                If UserResponse = vbRetry Then AbortGainTest() : Exit Sub
             End If
         End If
 
