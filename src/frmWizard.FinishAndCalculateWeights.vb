@@ -126,7 +126,7 @@ Partial Public Class frmWizard
         '
         Dim Fan As Integer
         ' Sized SensorCount + 1 so sensors can be indexed from 1.
-        Dim PWM(SensorCount) As Single
+        Dim Baseline(SensorCount) As Single
         Dim Usage As Single
         Dim Weighting(,) As Single
         Dim I As Integer
@@ -290,7 +290,7 @@ Partial Public Class frmWizard
         ' With Maximum 100 and 2 fans, a step is 33.33, giving 33, 66 and 99 after rounding. The
         ' Math.Min below keeps Value from passing Maximum, which a ProgressBar rejects with an
         ' exception.
-        PWM = ReadTempSensors()
+        Baseline = ReadTempSensors()
         'Run the test for each of the fans.....
         For Fan = 1 To FCCount
             ' MaxPWM text is converted implicitly to Single; text that is not a number throws
@@ -356,7 +356,7 @@ Partial Public Class frmWizard
         Next Fan
 
         'Calculate the weights
-        Weighting = CalculateWeightings(PWM, Temp)
+        Weighting = CalculateWeightings(Baseline, Temp)
 
         'Apply inverse-exponential adjustments to the temperature weights.
         Weighting = ApplyAcoustics(Weighting)
