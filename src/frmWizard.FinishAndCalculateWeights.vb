@@ -127,7 +127,7 @@ Partial Public Class frmWizard
         Dim Fan As Integer
         ' Sized SensorCount + 1 so sensors can be indexed from 1.
         Dim Baseline(SensorCount) As Single
-        Dim Usage As Single
+        Dim ProgressStep As Single
         Dim Weighting(,) As Single
         Dim I As Integer
         Dim J As Integer
@@ -193,7 +193,7 @@ Partial Public Class frmWizard
         Application.DoEvents()
 
         'Set the progress bar increment
-        Usage = (ProgressBar1.Maximum * (1 / (FCCount + 1)))
+        ProgressStep = (ProgressBar1.Maximum * (1 / (FCCount + 1)))
 
 
         'Set all the fans to minimum
@@ -284,7 +284,7 @@ Partial Public Class frmWizard
         End Select
 
         'Capture the baseline temperatures
-        ProgressBar1.Value = CInt(Usage)
+        ProgressBar1.Value = CInt(ProgressStep)
         ' Baseline readings with all fans at minimum, passed with Temp to CalculateWeightings.
         ' Progress is split into FCCount + 1 equal steps: one for this baseline and one per fan.
         ' With Maximum 100 and 2 fans, a step is 33.33, giving 33, 66 and 99 after rounding. The
@@ -352,7 +352,7 @@ Partial Public Class frmWizard
                 Application.DoEvents()
             Next
             'Adjust the progress bar
-            ProgressBar1.Value = Math.Min(ProgressBar1.Maximum, CInt(ProgressBar1.Value + Usage))
+            ProgressBar1.Value = Math.Min(ProgressBar1.Maximum, CInt(ProgressBar1.Value + ProgressStep))
         Next Fan
 
         'Calculate the weights
