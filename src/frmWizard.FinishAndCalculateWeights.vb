@@ -366,7 +366,7 @@ Partial Public Class frmWizard
             For I = 1 To SensorCount
                 ' Converts the fraction to a whole percent using CInt rounding, which rounds exact
                 ' halves to even. 0.125 gives 12 and 0.375 gives 38.
-                NewWeight = CSng(CInt(100 * 1 * Weighting(J, I)) / 1)
+                NewWeight = CSng(CInt(100 * Weighting(J, I)))
                 'Let the user know that new weights are being calculated
                 If CalculateFlag And ("" & NewWeight & " %" <> Grid(I, J).Text) Then
                     ' Red marks a weight that changed on a recalculation. The comparison only
