@@ -193,7 +193,7 @@ Partial Public Class frmWizard
         Application.DoEvents()
 
         'Set the progress bar increment
-        ProgressStep = (ProgressBar1.Maximum * (1 / (FCCount + 1)))
+        ProgressStep = ProgressBar1.Maximum * (1 / (FCCount + 1))
 
 
         'Set all the fans to minimum
