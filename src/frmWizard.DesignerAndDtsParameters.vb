@@ -1022,11 +1022,11 @@ Partial Public Class frmWizard
 
         Dim TextBoxValue As String
 
-        Dim MinTcSlope As Single = 0.0
-        Dim MaxTcSlope As Single = 3.0
-
         Dim MinTcOffset As Single = 0.0
-        Dim MaxTcOffset As Single = 0.1
+        Dim MaxTcOffset As Single = 3.0
+
+        Dim MinTcSlope As Single = 0.0
+        Dim MaxTcSlope As Single = 0.1
 
         Dim MinMaxAmbTemp As Single = 20.0
         Dim MaxMaxAmbTemp As Single = 50.0
@@ -1107,7 +1107,7 @@ Partial Public Class frmWizard
 
         ' Each test pairs a box number with its range, so an out-of-range value in any box falls
         ' through every later test to the final Else.
-        If (CurrentDtsBox = 1 Or CurrentDtsBox = 2) And CheckBoxData(TextBoxValue, MinTcSlope, MaxTcSlope) Then
+        If (CurrentDtsBox = 1 Or CurrentDtsBox = 2) And CheckBoxData(TextBoxValue, MinTcOffset, MaxTcOffset) Then
             ' OKToWrite gates every write to the tuning library; when it is false the entry is
             ' still formatted and range-checked but nothing is stored.
             If OKToWrite And CurrentDtsBox = 1 Then SetDtsTcOffset(CType(TextBoxValue, Single))
@@ -1116,7 +1116,7 @@ Partial Public Class frmWizard
             ' Boxes 1 and 2 (the intercepts) are checked against 0 to 3 and written with the offset
             ' setters; boxes 3 and 4 (the slopes) are checked against 0 to 0.1 and written with the
             ' slope setters, each the setter of the value it is loaded from.
-            If (CurrentDtsBox = 3 Or CurrentDtsBox = 4) And CheckBoxData(TextBoxValue, MinTcOffset, MaxTcOffset) Then
+            If (CurrentDtsBox = 3 Or CurrentDtsBox = 4) And CheckBoxData(TextBoxValue, MinTcSlope, MaxTcSlope) Then
                 If OKToWrite And CurrentDtsBox = 3 Then SetDtsTcSlope(CType(TextBoxValue, Single))
                 If OKToWrite And CurrentDtsBox = 4 Then SetDtsTmSlope(CType(TextBoxValue, Single))
             Else
