@@ -96,8 +96,6 @@ Partial Public Class frmWizard
         OPERATION_FAILED = 4
         USER_RETRY = 5
         SUCCESS = STEADYSTATE_ACHIEVED
-        TIMEOUT = TIMELIMIT_EXCEEDED : WaitTimeout = TIMELIMIT_EXCEEDED
-        TEMP_VIOLATION = TEMPLIMIT_EXCEEDED : ExceededLimits = TEMPLIMIT_EXCEEDED
         FAILED = OPERATION_FAILED
         MIN = 8
     End Enum

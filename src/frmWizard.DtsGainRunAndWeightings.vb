@@ -77,7 +77,7 @@ Partial Public Class frmWizard
         frmPlot.Temperature.Limit(Tthrottle).Visible = True
 
         ' The baseline steady state is taken with no MaxPower load, so cursor 1 marks the first
-        ' step up to 95. This wait has no WaitTimeout case, and a timeout carries on into the
+        ' step up to 95. This wait has no TIMELIMIT_EXCEEDED case, and a timeout carries on into the
         ' first pass.
         Select Case WaitForSteadyState(True, False)
             Case ReturnCodes.FAILED
@@ -86,7 +86,7 @@ Partial Public Class frmWizard
                     MsgBoxStyle.Critical)
                 Call AbortDTSGainTest()
                 Exit Sub
-            Case ReturnCodes.ExceededLimits
+            Case ReturnCodes.TEMPLIMIT_EXCEEDED
                 X = MsgBox("One or more temperature limits were exceeded. " _
                     & "Would you like to:" & vbCrLf & vbCrLf & _
                     "    Abort the wizard?" & vbCrLf & _
@@ -121,7 +121,7 @@ Partial Public Class frmWizard
                         MsgBoxStyle.Critical)
                     Call AbortDTSGainTest()
                     Exit Sub
-                Case ReturnCodes.ExceededLimits
+                Case ReturnCodes.TEMPLIMIT_EXCEEDED
                     X = MsgBox("One or more temperature limits were exceeded. " _
                         & "Would you like to:" & vbCrLf & vbCrLf & _
                         "    Abort the wizard?" & vbCrLf & _
@@ -136,7 +136,7 @@ Partial Public Class frmWizard
                         'DO NOTHING
                     End If
                 ' A timeout is accepted, and the test continues with the data gathered so far.
-                Case ReturnCodes.WaitTimeout
+                Case ReturnCodes.TIMELIMIT_EXCEEDED
                     'STAND BY
                 Case ReturnCodes.SUCCESS
                     'DO NOTHING
@@ -174,7 +174,7 @@ Partial Public Class frmWizard
                         MsgBoxStyle.Critical)
                     Call AbortDTSGainTest()
                     Exit Sub
-                Case ReturnCodes.ExceededLimits
+                Case ReturnCodes.TEMPLIMIT_EXCEEDED
                     X = MsgBox("One or more temperature limits were exceeded. " _
                         & "Would you like to:" & vbCrLf & vbCrLf & _
                         "    Abort the wizard?" & vbCrLf & _
@@ -188,7 +188,7 @@ Partial Public Class frmWizard
                     If X = MsgBoxResult.Ignore Then
                         'DO NOTHING
                     End If
-                Case ReturnCodes.WaitTimeout
+                Case ReturnCodes.TIMELIMIT_EXCEEDED
                     'STAND BY
                 Case ReturnCodes.SUCCESS
                     'DO NOTHING
@@ -225,7 +225,7 @@ Partial Public Class frmWizard
                         MsgBoxStyle.Critical)
                     Call AbortDTSGainTest()
                     Exit Sub
-                Case ReturnCodes.ExceededLimits
+                Case ReturnCodes.TEMPLIMIT_EXCEEDED
                     X = MsgBox("One or more temperature limits were exceeded. " _
                         & "Would you like to:" & vbCrLf & vbCrLf & _
                         "    Abort the wizard?" & vbCrLf & _
@@ -239,7 +239,7 @@ Partial Public Class frmWizard
                     If X = MsgBoxResult.Ignore Then
                         'DO NOTHING
                     End If
-                Case ReturnCodes.WaitTimeout
+                Case ReturnCodes.TIMELIMIT_EXCEEDED
                     'STAND BY
                 Case ReturnCodes.SUCCESS
                     'DO NOTHING
@@ -315,7 +315,7 @@ Partial Public Class frmWizard
                     Case ReturnCodes.SUCCESS
                         OptimalPower = MaxPowerArray(X)
                         Return ReturnCodes.SUCCESS
-                    Case ReturnCodes.ExceededLimits
+                    Case ReturnCodes.TEMPLIMIT_EXCEEDED
                         ' Above the lowest level, an over-limit run stops the load and waits about
                         ' 10 s (100 × 100 ms), then tries the next lower level. Messages are
                         ' pumped during the wait so the form keeps responding.
@@ -346,7 +346,7 @@ Partial Public Class frmWizard
                             ' exceeded limits.
                             Return ReturnCodes.MIN
                         End If
-                    Case ReturnCodes.WaitTimeout
+                    Case ReturnCodes.TIMELIMIT_EXCEEDED
                         Dim Response As Integer
                         Response = MsgBox("Steady-state temperatures were not achieved " _
                             & "within the allowed time. Would you like to:" _

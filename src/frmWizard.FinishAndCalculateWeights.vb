@@ -243,7 +243,7 @@ Partial Public Class frmWizard
                         Exit Sub
                     Case ReturnCodes.SUCCESS
                         'All is OK. Keep running test.
-                    Case ReturnCodes.TEMP_VIOLATION
+                    Case ReturnCodes.TEMPLIMIT_EXCEEDED
                         results = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                                "    Abort the wizard?" & vbCrLf & _
                                "    Retry the test from the beginning?" & vbCrLf & _
@@ -260,7 +260,7 @@ Partial Public Class frmWizard
                             'qst has chosen to ignore, so drop-through and continue!
                         End If
 
-                    Case ReturnCodes.TIMEOUT
+                    Case ReturnCodes.TIMELIMIT_EXCEEDED
                         results = MsgBox("Steady-state temperatures were not achieved within the allowed time. Would you like to:" & vbCrLf & vbCrLf & _
                                "    Abort the wizard?" & vbCrLf & _
                                "    Retry the test from the beginning?" & vbCrLf & _
@@ -304,7 +304,7 @@ Partial Public Class frmWizard
                     Exit Sub
                 Case ReturnCodes.SUCCESS
                     'All is OK. Keep running test.
-                Case ReturnCodes.TEMP_VIOLATION
+                Case ReturnCodes.TEMPLIMIT_EXCEEDED
                     results = MsgBox("One or more temperature limits were exceeded. Would you like to:" & vbCrLf & vbCrLf & _
                            "    Abort the wizard?" & vbCrLf & _
                            "    Retry the test from the beginning?" & vbCrLf & _
@@ -320,7 +320,7 @@ Partial Public Class frmWizard
                     If results = vbIgnore Then
                         'qst has chosen to ignore, so drop-through and continue!
                     End If
-                Case ReturnCodes.TIMEOUT
+                Case ReturnCodes.TIMELIMIT_EXCEEDED
                     results = MsgBox("Steady-state temperatures were not achieved within the allowed time. Would you like to:" & vbCrLf & vbCrLf & _
                            "    Abort the wizard?" & vbCrLf & _
                            "    Retry the test from the beginning?" & vbCrLf & _
