@@ -304,7 +304,7 @@ Partial Public Class frmWizard
             ' Channel(FanCount) is the extra channel after the last real fan, titled in
             ' ConfigurepnlDTSGainTune. GetDtsAmbTempMon is zero-based, hence the +1. Its -1 value
             ' reads Sensors(0), which ReadTempSensors never fills and which stays 0.
-            frmPlot.FanRPM.Channel(FanCount - 0).AddXY(PointCounter, TargetRpm(Sensors(1), Sensors(GetDtsAmbTempMon + 1), GetCPUTcontrol(), 101))
+            frmPlot.FanRPM.Channel(FanCount).AddXY(PointCounter, TargetRpm(Sensors(1), Sensors(GetDtsAmbTempMon + 1), GetCPUTcontrol(), 101))
         End If
 
         ' PointCounter is the shared X value for all three plots, so it advances once per tick,
